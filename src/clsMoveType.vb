@@ -13,6 +13,7 @@ Public Class moveType
     '****** Version  : Version : 1 20090524
 
     Public Shared mvType As Short
+    Public Const mvG00 As Short = 0, mvG01 As Short = 1 ' mvType codes of G00 and G01
     Public Shared Dnext, Lnext, Dnow, Lnow As Single 'Dnow:current Diameter; Lnow: current length
     Public Shared mT As String = "01" ' current moving  tool No
     Public Shared sp As Single '运动速度

@@ -20,6 +20,36 @@ Public Class ClsTool
     Friend toolData1(12) As toolData
     Friend Shared selTools() As String = {"90度外园刀", "60度螺纹刀", "外园切槽刀", _
                 "90度内孔刀", "60度内螺纹刀", "90度反向外园刀", "内孔切槽刀", "端面切槽刀"}
+
+    Public Sub New()
+        setTools()
+    End Sub
+    ''' <summary>
+    ''' Builds the outline of each type in selTools from the sizes, in pixels from the tip at (0, 0).
+    ''' Larger y is farther from the axis: outer tools reach away from it, inner ones towards it.
+    ''' </summary>
+    Sub setTools()
+        Dim h As Single = tB2 * Math.Sqrt(3) ' height of a 60° point tB2 * 2 wide
+        Dim b As Single = drD / 2 ' bar of the inner tools
+        Dim x As Single = tL1 + tL2 ' reach of the inner tools out of the bore
+        Dim d()() As Single = { _
+            New Single() {0, 0, 2 * tB2, tB3, 2 * tB2 + tL2, tB3, 2 * tB2 + tL2, tL1, tB2, tL1, 0, tL1 - tL2, 0, tB3}, _
+            New Single() {0, 0, tB2, h, tB2, tL1, -tB2, tL1, -tB2, h, 0, 0, 0, 0}, _
+            New Single() {0, 0, tB1, 0, tB1, tL1, tB1 + tL2, tL1, tB1 + tL2, tL1 + tL2, 0, tL1 + tL2, 0, 0}, _
+            New Single() {0, 0, 2 * tB2, -tB3, x, -tB3, x, -b, 0, -b, 0, -tB3, 0, 0}, _
+            New Single() {0, 0, tB2, -h, x, -h, x, -b, -tB2, -b, -tB2, -h, 0, 0}, _
+            New Single() {0, 0, -2 * tB2, tB3, -2 * tB2 - tL2, tB3, -2 * tB2 - tL2, tL1, -tB2, tL1, 0, tL1 - tL2, 0, tB3}, _
+            New Single() {0, 0, tB1, 0, tB1, -2 * tB2, x, -2 * tB2, x, -b, 0, -b, 0, 0}, _
+            New Single() {0, 0, 0, tB1, tL1, tB1, tL1, tB1 + tL2, x, tB1 + tL2, x, 0, 0, 0}}
+        For i As Short = 0 To UBound(d)
+            toolData1(i).Numb = i + 1
+            toolData1(i).Name = selTools(i)
+            ReDim toolData1(i).ArData(6)
+            For k As Short = 0 To 6
+                toolData1(i).ArData(k) = New Point(d(i)(2 * k), d(i)(2 * k + 1))
+            Next
+        Next
+    End Sub
     ''' <summary>
     ''' Draws the tool at diameter Dnow and length Lnow. t is a 1-based tool number, so "1" selects
     ''' the first name in selTools, and t must be "1" to "8".

@@ -134,7 +134,7 @@ Public Class ClsG71_Sms
             moveType.Fm = hzV(111)
 
         ElseIf mG_98 = "95" Then
-            moveType.Fm = hzV(111) * mS
+            moveType.Fm = hzV(111) * Line_Gsk980.mS
         End If
 
 
@@ -294,7 +294,7 @@ Public Class ClsG71_Sms
             moveType.Fm = hzV(112)
 
         ElseIf mG_98 = "95" Then
-            moveType.Fm = hzV(112) * mS
+            moveType.Fm = hzV(112) * Line_Gsk980.mS
         End If
 
 
@@ -575,7 +575,7 @@ Public Class ClsG76
             Line_Gsk980.mL = L2
 
             moveType.Fm = F2
-            moveType.mS = mS
+            moveType.mS = Line_Gsk980.mS
             doG92()
 
             ClsG71.doEsp()
@@ -607,7 +607,7 @@ Public Class ClsG76
             Line_Gsk980.mL = L2
 
             moveType.Fm = F2
-            moveType.mS = mS
+            moveType.mS = Line_Gsk980.mS
             doG92()
             ClsG71.doEsp()
             Dx1 = Dx1 - cutStep
@@ -696,7 +696,7 @@ Public Class ClsG76_Hnc
             Line_Gsk980.mL = L2
 
             moveType.Fm = F2
-            moveType.mS = mS
+            moveType.mS = Line_Gsk980.mS
             doG92()
 
             ClsG71.doEsp()
@@ -723,7 +723,7 @@ Public Class ClsG76_Hnc
             Line_Gsk980.mL = L2
 
             moveType.Fm = F2
-            moveType.mS = mS
+            moveType.mS = Line_Gsk980.mS
 
             doG92()
             ClsG71.doEsp()
@@ -812,7 +812,7 @@ Public Class ClsG76_Sms
             End If
             moveType.Lnext = L2
             moveType.Fm = P2
-            moveType.mS = mS
+            moveType.mS = Line_Gsk980.mS
             moveType.mvType = 4
             moveType.main()
 
