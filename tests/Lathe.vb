@@ -56,12 +56,13 @@ Module Lathe
         Return f
     End Function
 
-    Sub Stock(ByVal d As String, ByVal l As String, Optional ByVal dIn As String = "0", Optional ByVal lIn As String = "0")
+    ''' <summary>Sets the stock through Form2's 确定; returns the messages shown.</summary>
+    Function Stock(ByVal d As String, ByVal l As String, Optional ByVal dIn As String = "0", Optional ByVal lIn As String = "0") As List(Of String)
         Dim f As Form2 = My.MyProject.Forms.Form2
         f.Show()
         f.txtD.Text = d : f.txtL.Text = l : f.txtDin.Text = dIn : f.txtLin.Text = lIn
-        f.Button1.PerformClick()
-    End Sub
+        Return Messages(Sub() f.Button1.PerformClick())
+    End Function
 
     ''' <summary>
     ''' Runs a program in automatic mode as the runner does, from a file in a fresh folder (where its
