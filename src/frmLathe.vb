@@ -30,7 +30,7 @@ Public Class frmLathe
             End If
         End If
     End Sub
-    Private Sub _Option3_0_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _Option3_0.CheckedChanged, _Option3_1.CheckedChanged, _Option3_2.CheckedChanged, _Option3_3.CheckedChanged, _Option3_4.CheckedChanged, _Option3_5.CheckedChanged
+    Private Sub _Option3_0_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _Option3_0.CheckedChanged, _Option3_1.CheckedChanged, _Option3_2.CheckedChanged, _Option3_3.CheckedChanged, _Option3_4.CheckedChanged, _Option3_5.CheckedChanged, _Option3_6.CheckedChanged, _Option3_7.CheckedChanged
 
         If sender.name <> "" Then
             If sender.checked = True Then
@@ -56,7 +56,7 @@ Public Class frmLathe
     End Sub
     Private Sub frmLathe_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Checked raises CheckedChanged only on change, so a stored 0 on the already checked
-        ' default does not set ncType here; values outside 0 to 5 keep the designer default.
+        ' default does not set ncType here; values outside 0 to 7 keep the designer default.
         Select Case My.Settings.nctype
             Case 0
                 _Option3_0.Checked = True
@@ -70,6 +70,10 @@ Public Class frmLathe
                 _Option3_4.Checked = True
             Case 5
                 _Option3_5.Checked = True
+            Case 6
+                _Option3_6.Checked = True
+            Case 7
+                _Option3_7.Checked = True
         End Select
 
 

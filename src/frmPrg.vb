@@ -131,6 +131,7 @@ er1:
                     nc = New Line_Gsk980
                     Line_Gsk980.mG_98 = "98"
             End Select
+            ln = nc
             frmMain.Focus()
             ' runNumber is a Short. A program whose UBound exceeds 32767 raises an overflow, which
             ' the Catch below reports.
@@ -295,7 +296,8 @@ er1:
             End If
         Next i
         fstr = fstrTmp
-        tmpstr = Split(fstr, vbCrLf)
+        ' A typed Enter may give a bare LF; every line break becomes vbCrLf on the way out.
+        tmpstr = Split(Replace(fstr, vbCrLf, vbLf), vbLf)
         ReDim tstr(UBound(tmpstr))
         For i = 0 To UBound(tmpstr)
             If tmpstr(i) <> "" Then
