@@ -65,6 +65,8 @@ Public Class ClsG71_Hnc
             cmdCode.cmdLine = all_prg(i)
             cmdCode.main()
             G71Data_1(i - startN).Gcd = cmdCode.GM
+            ' Single-digit G codes are padded so they match two-character codes like "01".
+            If G71Data_1(i - startN).Gcd.Length = 1 Then G71Data_1(i - startN).Gcd = "0" + G71Data_1(i - startN).Gcd
             G71Data_1(i - startN).Dn = cmdCode.D
             G71Data_1(i - startN).Ln = cmdCode.L
             G71Data_1(i - startN).Rn = cmdCode.R

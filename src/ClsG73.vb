@@ -41,7 +41,7 @@ Public Class ClsG73
         moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
         tmpObj = frmMain.frmPrg1.runNumber
-        frmMain.frmPrg1.runNumber = endN
+        frmMain.frmPrg1.runNumber = endN : outG71 = True
     End Sub
 
 End Class

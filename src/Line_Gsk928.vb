@@ -66,12 +66,6 @@ Public Class Line_Gsk928
         End If
 
         If moveType.Dnow <> moveType.Dnext Or moveType.Lnow <> moveType.Lnext Then
-            If mG_1 = "02" Then
-                mG_1 = "03"
-            ElseIf mG_1 = "03" Then
-                mG_1 = "02"
-            End If
-
             If moveType.Dnow <> moveType.Dnext Or moveType.Lnow <> moveType.Lnext Then
                 ' A pending G71, G72 or G75 skips the single move and runs the cycle instead.
                 If G7X > 0 Then GoTo LL
@@ -79,6 +73,9 @@ Public Class Line_Gsk928
                 Select Case mG_1
                     Case "00", "01", "02", "03"
                         moveType.mvType = CInt(mG_1)
+                        ' G02 and G03 swap for the move only; the modal code stays as written.
+                        If mG_1 = "02" Then moveType.mvType = 3
+                        If mG_1 = "03" Then moveType.mvType = 2
                         If mR > 0 Then moveType.Rc = mR
                         moveType.main()
                         ' The radius is cleared so it does not carry into a later arc.
@@ -193,6 +190,7 @@ LL:         If G7X > 0 Then
                     frmMain.frmPrg1.runNumber = newRunnumber
                 Case "L"c
                     tm = CInt(s)
+                    doneTm = 0
                 Case "M"c
                     If LineAr(N2) = "M99" Then
                         ' Counts M99 passes against the L count. With L3, the first two passes

@@ -82,7 +82,7 @@ Public Class ClsG65
             ' gives TDa 100 and Pnumber 23.
             Dim num As Short = CInt(Right(cmdLine(i + 1), 3))
 
-            TDa = num \ 100 * 100
+            TDa = (num \ 100) * 100
             Pnumber = num - TDa
         End If
     End Sub
@@ -91,7 +91,7 @@ Public Class ClsG65
         If Left(cmdLine(i + 2), 2) = "Q#" Then
             num = CInt(Right(cmdLine(i + 2), 3))
 
-            TDa = num \ 100 * 100
+            TDa = (num \ 100) * 100
             Qnumber = CInt(Right(cmdLine(i + 2), 3)) - TDa
 
             System.Diagnostics.Debug.WriteLine(cmdLine(i + 2), CStr(Qnumber))
@@ -116,7 +116,7 @@ Public Class ClsG65
         ElseIf Left(cmdLine(i + 3), 2) = "R#" Then
             num = CInt(Right(cmdLine(i + 3), 3))
 
-            TDa = num \ 100 * 100
+            TDa = (num \ 100) * 100
             Rnumber = CInt(Right(cmdLine(i + 3), 3)) - TDa
 
             Rvalue = hzV(Rnumber)

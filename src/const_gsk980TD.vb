@@ -387,7 +387,7 @@ Public Class ClsG75
         ' the subprogram.
         cmdRunLines = Split(frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber + 1), " ")
         If M98 = True Then
-            cmdRunLines = Split(frmMain.frmPrg_sub.prgLns(frmMain.frmPrg1.runNumber + 1), " ")
+            cmdRunLines = Split(frmMain.frmPrg_sub.prgLns(frmMain.frmPrg_sub.runNumber + 1), " ")
         End If
         D0 = moveType.Dnow
         L0 = moveType.Lnow

@@ -30,11 +30,10 @@ Public Class lineCode
                 Case "M", "G"
                     GM = lineA(i).Substring(1)
                 Case "X"
-                    D = CSng(lineA(i).Substring(1))
-                    If MdlVar.ncType = 3 And line_Siemens.UW Then D += CSng(lineA(i).Substring(1))
+                    ' Under Siemens G91 the value is an increment on the previous D.
+                    If MdlVar.ncType = 3 And line_Siemens.UW Then D += CSng(lineA(i).Substring(1)) Else D = CSng(lineA(i).Substring(1))
                 Case "Z"
-                    L = CSng(lineA(i).Substring(1))
-                    If MdlVar.ncType = 3 And line_Siemens.UW Then L += CSng(lineA(i).Substring(1))
+                    If MdlVar.ncType = 3 And line_Siemens.UW Then L += CSng(lineA(i).Substring(1)) Else L = CSng(lineA(i).Substring(1))
                 Case "U"
                     ' U and W are added to the current D and L.
                     D += CSng(lineA(i).Substring(1))

@@ -24,7 +24,7 @@ Public Class FormTests
 
     <Fact>
     Sub ToolIsDrawnRedAtItsTip()
-        Dim f As frmMain = Lathe.Ready()
+        Dim f As frmMain = Lathe.Ready(0, True)
         f.clstool1.showTool("01", 100, 10)
         Dim tip As New Point(CInt((10 + frmMain.offL) * frmMain.per), CInt((50 + frmMain.offHD) * frmMain.per))
         Assert.Equal(Color.Red.ToArgb(), frmMain.bm.GetPixel(tip.X + 5, tip.Y + 10).ToArgb())
@@ -33,7 +33,7 @@ Public Class FormTests
 
     <Fact>
     Sub MovingToolCutsTheStock()
-        Lathe.Ready()
+        Lathe.Ready(0, True)
         moveType.Dnext = 70 : moveType.Lnext = 2 : moveType.mvType = 0 : moveType.main()
         moveType.Lnext = -40 : moveType.mvType = 1 : moveType.main()
         Assert.Equal(Lathe.Cut, Lathe.Pixel(74, -20))
@@ -43,7 +43,7 @@ Public Class FormTests
 
     <Fact>
     Sub FrmToolSizesChangeTheOutline()
-        Dim f As frmMain = Lathe.Ready()
+        Dim f As frmMain = Lathe.Ready(0, True)
         Dim t As frmTool = My.MyProject.Forms.frmTool
         t.Show()
         Assert.Equal("T01 90度外园刀", t.ListBox1.Items(0))

@@ -41,12 +41,13 @@ Module Lathe
 
     ''' <summary>
     ''' Start, dialect, a fast run, stock 80 x 160 through Form2, NC on and the tool at its
-    ''' reference point.
+    ''' reference point. Cuts are drawn into the stock picture (frmMain.bm) only with draw; without,
+    ''' the high-speed mode draws on the screen alone, which is much faster under Mono.
     ''' </summary>
-    Function Ready(Optional ByVal nc As Short = 0) As frmMain
+    Function Ready(Optional ByVal nc As Short = 0, Optional ByVal draw As Boolean = False) As frmMain
         Dim f As frmMain = Start()
         My.Settings.nctype = nc : ncType = nc
-        highSpeed = False : speedStep = 0 : scrawSpeed = 0.01
+        highSpeed = Not draw : speedStep = 0 : scrawSpeed = 0.01
         Esp = False : dataErr = False : endPrg = False : m_Pause = False
         Line_Gsk980.G7X = 0 : Line_Gsk980.M98 = False : Line_Gsk980.mS = 0
         Stock(80, 160)
@@ -88,7 +89,7 @@ Module Lathe
     ''' </summary>
     Function Messages(ByVal action As Action) As List(Of String)
         Dim seen As New List(Of String)
-        Dim t As New Timer With {.Interval = 30}
+        Dim t As New Timer With {.Interval = 1000}
         AddHandler t.Tick, Sub()
                                For Each frm As Form In Application.OpenForms
                                    If frm.GetType().Name.Contains("MessageBox") Then

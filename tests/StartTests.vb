@@ -23,7 +23,7 @@ Public Class StartTests
 
     <Fact>
     Sub Gsk928TurningCycleEndsAtItsStart()
-        Lathe.Ready(1)
+        Lathe.Ready(1, True)
         Lathe.Run("G00 X84 Z2" & vbLf & "G01 F100" & vbLf & "G90 X76 Z-40")
         Assert.Equal(84, moveType.Dnow, 1)
         Assert.Equal(2, moveType.Lnow, 1)
