@@ -49,9 +49,12 @@ Module Lathe
         My.Settings.nctype = nc : ncType = nc
         highSpeed = Not draw : speedStep = 0 : scrawSpeed = 0.01
         Esp = False : dataErr = False : endPrg = False : m_Pause = False
-        Line_Gsk980.G7X = 0 : Line_Gsk980.M98 = False : Line_Gsk980.mS = 0
+        ' A new start clears what earlier runs leave in the interpreters' shared state.
+        Line_Gsk980.G7X = 0 : Line_Gsk980.M98 = False : Line_Gsk980.mS = 0 : Line_Gsk980.isG70 = False
+        ClsG71.outG71 = False : ClsG71.outG72 = False : line_Siemens.UW = False
         Stock(80, 160)
         If Not frmMain.Ready Then f.Command2.PerformClick()
+        f._Option1_0.Checked = True
         moveType.mT = "01"
         f.Command1.PerformClick()
         Return f
@@ -115,6 +118,20 @@ Module Lathe
         Next
         Return frm.Text
     End Function
+
+    ''' <summary>
+    ''' After frmMain.ext: the quit that Application.Exit posts ends the next modal loop, here an
+    ''' empty message box, and the next start is a new one.
+    ''' </summary>
+    Sub AfterExit()
+        Messages(Sub() MsgBox(""))
+        frmMain.Ready = False
+    End Sub
+
+    ''' <summary>Calls a private event handler of a form as its event would.</summary>
+    Sub Raise(ByVal target As Object, ByVal handler As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, New Object() {target, e})
+    End Sub
 
     ''' <summary>
     ''' The colour of the picture at X (diameter) and Z in the half above the axis, where the tool
