@@ -63,7 +63,7 @@ Public Class FormTests
     Sub GuestLoginStartsTheTimeLimit()
         Dim f As frmMain = Lathe.Start()
         Dim l As frmlog = My.MyProject.Forms.frmlog
-        tmpLog = False
+        Log = False : tmpLog = False
         l.Show()
         l.txtUser.Text = "guest"
         l.Button1.PerformClick()
@@ -71,6 +71,9 @@ Public Class FormTests
             Assert.True(tmpLog)
             Assert.True(f.Timer1.Enabled)
             Assert.False(l.Visible)
+            My.MyProject.Forms.Form2.Hide()
+            f.m11.PerformClick()
+            Assert.True(My.MyProject.Forms.Form2.Visible)
         Finally
             f.Timer1.Stop()
             tmpLog = False

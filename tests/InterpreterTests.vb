@@ -5,14 +5,10 @@ Imports System.Collections.Generic
 ''' </summary>
 Public Class InterpreterTests
 
-    Private Shared Function Lines(ByVal ParamArray l() As String) As String
-        Return String.Join(vbLf, l)
-    End Function
-
     <Fact>
     Sub Gsk980G65StoresIntoTheNamedVariable()
         Lathe.Ready(0)
-        Lathe.Run(Lines("G00 X90 Z2", "G65 H01 P#101 Q76", "G01 X#101 F100"))
+        Lathe.Run(Lathe.Lines("G00 X90 Z2", "G65 H01 P#101 Q76", "G01 X#101 F100"))
         Assert.Equal(76, hzV(1))
         Assert.Equal(76, moveType.Dnow, 1)
     End Sub
@@ -20,7 +16,7 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk980G65TakesANegatedVariableAsR()
         Lathe.Ready(0)
-        Dim m = Lathe.Run(Lines("G65 H01 P#101 Q30", "G65 H01 P#102 Q5", "G65 H02 P#100 Q#101 R-#102"))
+        Dim m = Lathe.Run(Lathe.Lines("G65 H01 P#101 Q30", "G65 H01 P#102 Q5", "G65 H02 P#100 Q#101 R-#102"))
         Assert.Empty(m)
         Assert.Equal(25, hzV(0))
     End Sub
@@ -28,7 +24,7 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk980G70FinishesAfterG73()
         Lathe.Ready(0, True)
-        Lathe.Run(Lines("G00 X82 Z2", "G73 U3 W0 R3", "G73 P10 Q20 U4 W0.2 F100", "N10 G00 X40", "G01 Z-30", "X60 Z-60", "N20 X82", "G70 P10 Q20"))
+        Lathe.Run(Lathe.Lines("G00 X82 Z2", "G73 U3 W0 R3", "G73 P10 Q20 U4 W0.2 F100", "N10 G00 X40", "G01 Z-30", "X60 Z-60", "N20 X82", "G70 P10 Q20"))
         Assert.Equal(Lathe.Cut, Lathe.Pixel(42, -15))
         Assert.Equal(Lathe.Black, Lathe.Pixel(38, -15))
     End Sub
@@ -37,8 +33,8 @@ Public Class InterpreterTests
     Sub Gsk980G75InASubprogramReadsItsOwnLines()
         Lathe.Ready(0, True)
         Dim subs As New Dictionary(Of String, String)
-        subs("O0002") = Lines("G00 X84 Z-20", "G75 R1", "G75 X60 Z-30 P2000 Q2000 F50", "G00 X90 Z2", "M99").Replace(vbLf, vbCrLf)
-        Lathe.Run(Lines("G00 X90 Z2", "T0303", "M98 P0002", "G00 X95 Z10"), subs)
+        subs("O0002") = Lathe.Lines("G00 X84 Z-20", "G75 R1", "G75 X60 Z-30 P2000 Q2000 F50", "G00 X90 Z2", "M99").Replace(vbLf, vbCrLf)
+        Lathe.Run(Lathe.Lines("G00 X90 Z2", "T0303", "M98 P0002", "G00 X95 Z10"), subs)
         Assert.Equal(Lathe.Cut, Lathe.Pixel(62, -25.5))
         Assert.Equal(95, moveType.Dnow, 1)
         Assert.Equal(10, moveType.Lnow, 1)
@@ -47,7 +43,7 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk928G33Threads()
         Lathe.Ready(1)
-        Lathe.Run(Lines("G00 X70 Z2", "S500", "G33 Z-30 P2"))
+        Lathe.Run(Lathe.Lines("G00 X70 Z2", "S500", "G33 Z-30 P2"))
         Assert.Equal(4, moveType.mvType)
         Assert.Equal(2, moveType.Fm)
         Assert.Equal(-30, moveType.Lnow, 1)
@@ -56,7 +52,7 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk928M98CountsEachCallFromItsL()
         Lathe.Ready(1)
-        Lathe.Run(Lines("G00 X90 Z2", "M98 P100 L3", "M98 P200 L2", "M30", "N100 G00 U-2", "M99", "N200 G00 W-1", "M99"))
+        Lathe.Run(Lathe.Lines("G00 X90 Z2", "M98 P100 L3", "M98 P200 L2", "M30", "N100 G00 U-2", "M99", "N200 G00 W-1", "M99"))
         Assert.Equal(84, moveType.Dnow, 1)
         Assert.Equal(0, moveType.Lnow, 1)
     End Sub
@@ -64,7 +60,7 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk928ModalArcKeepsItsTurn()
         Lathe.Ready(1)
-        Lathe.Run(Lines("G00 X20 Z2", "G01 Z-20 F100", "G02 X40 Z-30 R10", "X20 Z-40 R10"))
+        Lathe.Run(Lathe.Lines("G00 X20 Z2", "G01 Z-20 F100", "G02 X40 Z-30 R10", "X20 Z-40 R10"))
         Assert.Equal("02", Line_Gsk980.mG_1)
         Assert.Equal(3, moveType.mvType)
         Assert.Equal(-40, moveType.Lnow, 1)
@@ -73,7 +69,7 @@ Public Class InterpreterTests
     <Fact>
     Sub HncG71ContourWithG0G1()
         Lathe.Ready(2, True)
-        Dim m = Lathe.Run(Lines("G00 X82 Z2", "G71 U2 R1 P10 Q20 X0.5 Z0.2 F100", "N10 G0 X40", "G1 Z-30", "X60 Z-40", "N20 X82"))
+        Dim m = Lathe.Run(Lathe.Lines("G00 X82 Z2", "G71 U2 R1 P10 Q20 X0.5 Z0.2 F100", "N10 G0 X40", "G1 Z-30", "X60 Z-40", "N20 X82"))
         Assert.Empty(m)
         Assert.Equal(Lathe.Cut, Lathe.Pixel(44, -15))
         Assert.Equal(Lathe.Black, Lathe.Pixel(38, -15))
@@ -88,7 +84,7 @@ Public Class InterpreterTests
     <Fact>
     Sub SiemensCallsSubprogramsAfterACname()
         Lathe.Ready(3)
-        Lathe.Run(Lines("G0 X90 Z2", "_CNAME=""K1""", "CUT1"), Spf("CUT1", "G0 X50 Z-5", "RET"))
+        Lathe.Run(Lathe.Lines("G0 X90 Z2", "_CNAME=""K1""", "CUT1"), Spf("CUT1", "G0 X50 Z-5", "RET"))
         Assert.Equal(50, moveType.Dnow, 1)
         Assert.Equal(-5, moveType.Lnow, 1)
     End Sub
@@ -96,14 +92,14 @@ Public Class InterpreterTests
     <Fact>
     Sub SiemensCallWithoutPRunsOnce()
         Lathe.Ready(3)
-        Lathe.Run(Lines("G0 X90 Z2", "CUT2 P2", "CUT2"), Spf("CUT2", "G91 G0 Z-1", "G90"))
+        Lathe.Run(Lathe.Lines("G0 X90 Z2", "CUT2 P2", "CUT2"), Spf("CUT2", "G91 G0 Z-1", "G90"))
         Assert.Equal(-1, moveType.Lnow, 1)
     End Sub
 
     <Fact>
     Sub SiemensLabelLoopsWithGotob()
         Lathe.Ready(3)
-        Dim m = Lathe.Run(Lines("R1=0", "LOOP1:", "R1=R1+1", "IF R1 < 3 GOTOB LOOP1", "G0 X50 Z-5"))
+        Dim m = Lathe.Run(Lathe.Lines("R1=0", "LOOP1:", "R1=R1+1", "IF R1 < 3 GOTOB LOOP1", "G0 X50 Z-5"))
         Assert.Empty(m)
         Assert.Equal(3, hzV(1))
         Assert.Equal(50, moveType.Dnow, 1)
@@ -112,7 +108,7 @@ Public Class InterpreterTests
     <Fact>
     Sub SiemensG91ContourForLcyc95()
         Lathe.Ready(3, True)
-        Lathe.Run(Lines("G0 X84 Z2", "_CNAME=""KONTUR""", "R105=1 R106=0.5 R108=2 R110=1 R111=0.2", "G91", "LCYC95", "G90"),
+        Lathe.Run(Lathe.Lines("G0 X84 Z2", "_CNAME=""KONTUR""", "R105=1 R106=0.5 R108=2 R110=1 R111=0.2", "G91", "LCYC95", "G90"),
                   Spf("KONTUR", "G1 X40 Z0", "Z-30", "X42"))
         Assert.Equal(Lathe.Cut, Lathe.Pixel(45, -20))
         Assert.Equal(Lathe.Black, Lathe.Pixel(38, -20))

@@ -5,10 +5,6 @@ Imports System.Collections.Generic
 ''' </summary>
 Public Class JobTests
 
-    Private Shared Function Lines(ByVal ParamArray l() As String) As String
-        Return String.Join(vbLf, l)
-    End Function
-
     <Fact>
     Sub MachineSettingsAreSetAndSaved()
         Lathe.Start()
@@ -142,7 +138,7 @@ Public Class JobTests
     <Fact>
     Sub Gsk980RoughsAndFinishesAPart()
         Lathe.Ready(0, True)
-        Lathe.Run(Lines("G00 X82 Z2", "G71 U2 R1", "G71 P10 Q20 U0.5 W0.2 F100", "N10 G00 X60", "G01 Z-15", "X70 Z-20", "N20 X82", "G70 P10 Q20", "G00 X90 Z10"))
+        Lathe.Run(Lathe.Lines("G00 X82 Z2", "G71 U2 R1", "G71 P10 Q20 U0.5 W0.2 F100", "N10 G00 X60", "G01 Z-15", "X70 Z-20", "N20 X82", "G70 P10 Q20", "G00 X90 Z10"))
         Assert.Equal(90, moveType.Dnow, 1)
         Assert.Equal(10, moveType.Lnow, 1)
         Assert.Equal(Lathe.Cut, Lathe.Pixel(64, -8))
@@ -152,7 +148,7 @@ Public Class JobTests
     <Fact>
     Sub Gsk928RoughsWithItsG71()
         Lathe.Ready(1, True)
-        Lathe.Run(Lines("G00 X82 Z2", "G71 X60 I4 K1 L3 F100", "G01 Z-15", "X70 Z-20", "X82", "G00 X90 Z10"))
+        Lathe.Run(Lathe.Lines("G00 X82 Z2", "G71 X60 I4 K1 L3 F100", "G01 Z-15", "X70 Z-20", "X82", "G00 X90 Z10"))
         Assert.Equal(90, moveType.Dnow, 1)
         Assert.Equal(10, moveType.Lnow, 1)
         Assert.Equal(Lathe.Cut, Lathe.Pixel(64, -8))
@@ -162,7 +158,7 @@ Public Class JobTests
     <Fact>
     Sub HncLoopsWithWhileAndVariables()
         Lathe.Ready(2, True)
-        Lathe.Run(Lines("G00 X82 Z2", "#1 = 80", "WHILE [#1 GT 70]", "#1 = #1 - 4", "G01 X[#1] F200", "G01 Z-10", "G00 X82", "G00 Z2", "ENDW", "G00 X90 Z10"))
+        Lathe.Run(Lathe.Lines("G00 X82 Z2", "#1 = 80", "WHILE [#1 GT 70]", "#1 = #1 - 4", "G01 X[#1] F200", "G01 Z-10", "G00 X82", "G00 Z2", "ENDW", "G00 X90 Z10"))
         Assert.Equal(68, hzV(1))
         Assert.Equal(90, moveType.Dnow, 1)
         Assert.Equal(Lathe.Cut, Lathe.Pixel(74, -5))
@@ -174,7 +170,7 @@ Public Class JobTests
         Lathe.Ready(4, True)
         Dim subs As New Dictionary(Of String, String)
         subs("O0005") = "G00 X84 Z-5" & vbCrLf & "G00 X70" & vbCrLf & "G00 X84" & vbCrLf & "M99"
-        Dim m = Lathe.Run(Lines("#1 = 0", "N10 #1 = #1 + 1", "IF [#1 LT 3] GOTO 10", "M98 P0005", "G00 X90 Z10"), subs)
+        Dim m = Lathe.Run(Lathe.Lines("#1 = 0", "N10 #1 = #1 + 1", "IF [#1 LT 3] GOTO 10", "M98 P0005", "G00 X90 Z10"), subs)
         Assert.Empty(m)
         Assert.Equal(3, hzV(1))
         Assert.Equal(90, moveType.Dnow, 1)
@@ -185,14 +181,14 @@ Public Class JobTests
     <Fact>
     Sub RunsStopOnBadData()
         Lathe.Ready(0)
-        Dim m = Lathe.Run(Lines("G00 X70 Z2", "G32 Z-30 F2"))
+        Dim m = Lathe.Run(Lathe.Lines("G00 X70 Z2", "G32 Z-30 F2"))
         Assert.Equal("车螺纹必须有适当的主轴转速。", m(0))
         Assert.Equal(2, moveType.Lnow, 1)
-        m = Lathe.Run(Lines("G00 X40 Z2", "G02 X80 Z-40 R5"))
+        m = Lathe.Run(Lathe.Lines("G00 X40 Z2", "G02 X80 Z-40 R5"))
         Assert.Equal("园弧数据错误，请检查！", m(0))
         Assert.True(dataErr)
         Lathe.Ready(4)
-        m = Lathe.Run(Lines("G99 G01 X70 F10", "M30"))
+        m = Lathe.Run(Lathe.Lines("G99 G01 X70 F10", "M30"))
         Assert.Equal("每转进刀量太大了！", m(0))
         Assert.True(Esp)
     End Sub
@@ -201,7 +197,7 @@ Public Class JobTests
     Sub GuestIsRefusedMacroExpressions()
         Lathe.Ready(2)
         Log = False
-        Dim m = Lathe.Run(Lines("#1 = 5", "G00 X90 Z2"))
+        Dim m = Lathe.Run(Lathe.Lines("#1 = 5", "G00 X90 Z2"))
         Assert.StartsWith("guest用户使用宏程序表达式功能受限制", m(0))
         Assert.True(Esp)
     End Sub

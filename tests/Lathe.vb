@@ -68,6 +68,11 @@ Module Lathe
         Return Messages(Sub() f.Button1.PerformClick())
     End Function
 
+    ''' <summary>A program of these lines.</summary>
+    Function Lines(ByVal ParamArray l() As String) As String
+        Return String.Join(vbLf, l)
+    End Function
+
     ''' <summary>
     ''' Runs a program in automatic mode as the runner does, from a file in a fresh folder (where its
     ''' subprogram files may be written first). Returns the messages shown.
