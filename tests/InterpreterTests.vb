@@ -1,5 +1,3 @@
-Imports System.Collections.Generic
-
 ''' <summary>
 ''' The interpreter slips: each program runs through frmPrg.runPrg as the program runs it.
 ''' </summary>
@@ -32,9 +30,8 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk980G75InASubprogramReadsItsOwnLines()
         Lathe.Ready(0, True)
-        Dim subs As New Dictionary(Of String, String)
-        subs("O0002") = Lathe.Lines("G00 X84 Z-20", "G75 R1", "G75 X60 Z-30 P2000 Q2000 F50", "G00 X90 Z2", "M99").Replace(vbLf, vbCrLf)
-        Lathe.Run(Lathe.Lines("G00 X90 Z2", "T0303", "M98 P0002", "G00 X95 Z10"), subs)
+        Lathe.Run(Lathe.Lines("G00 X90 Z2", "T0303", "M98 P0002", "G00 X95 Z10"),
+                  Lathe.File("O0002", "G00 X84 Z-20", "G75 R1", "G75 X60 Z-30 P2000 Q2000 F50", "G00 X90 Z2", "M99"))
         Assert.Equal(Lathe.Cut, Lathe.Pixel(62, -25.5))
         Assert.Equal(95, moveType.Dnow, 1)
         Assert.Equal(10, moveType.Lnow, 1)
@@ -75,16 +72,10 @@ Public Class InterpreterTests
         Assert.Equal(Lathe.Black, Lathe.Pixel(38, -15))
     End Sub
 
-    Private Shared Function Spf(ByVal name As String, ByVal ParamArray l() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        d(name & ".SPF") = String.Join(vbCrLf, l)
-        Return d
-    End Function
-
     <Fact>
     Sub SiemensCallsSubprogramsAfterACname()
         Lathe.Ready(3)
-        Lathe.Run(Lathe.Lines("G0 X90 Z2", "_CNAME=""K1""", "CUT1"), Spf("CUT1", "G0 X50 Z-5", "RET"))
+        Lathe.Run(Lathe.Lines("G0 X90 Z2", "_CNAME=""K1""", "CUT1"), Lathe.File("CUT1.SPF", "G0 X50 Z-5", "RET"))
         Assert.Equal(50, moveType.Dnow, 1)
         Assert.Equal(-5, moveType.Lnow, 1)
     End Sub
@@ -92,7 +83,7 @@ Public Class InterpreterTests
     <Fact>
     Sub SiemensCallWithoutPRunsOnce()
         Lathe.Ready(3)
-        Lathe.Run(Lathe.Lines("G0 X90 Z2", "CUT2 P2", "CUT2"), Spf("CUT2", "G91 G0 Z-1", "G90"))
+        Lathe.Run(Lathe.Lines("G0 X90 Z2", "CUT2 P2", "CUT2"), Lathe.File("CUT2.SPF", "G91 G0 Z-1", "G90"))
         Assert.Equal(-1, moveType.Lnow, 1)
     End Sub
 
@@ -109,7 +100,7 @@ Public Class InterpreterTests
     Sub SiemensG91ContourForLcyc95()
         Lathe.Ready(3, True)
         Lathe.Run(Lathe.Lines("G0 X84 Z2", "_CNAME=""KONTUR""", "R105=1 R106=0.5 R108=2 R110=1 R111=0.2", "G91", "LCYC95", "G90"),
-                  Spf("KONTUR", "G1 X40 Z0", "Z-30", "X42"))
+                  Lathe.File("KONTUR.SPF", "G1 X40 Z0", "Z-30", "X42"))
         Assert.Equal(Lathe.Cut, Lathe.Pixel(45, -20))
         Assert.Equal(Lathe.Black, Lathe.Pixel(38, -20))
     End Sub

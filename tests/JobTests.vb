@@ -1,5 +1,3 @@
-Imports System.Collections.Generic
-
 ''' <summary>
 ''' One test for each job of the program that needs no new code, through the program's own forms.
 ''' </summary>
@@ -168,9 +166,8 @@ Public Class JobTests
     <Fact>
     Sub FanucLoopsWithIfGotoAndCallsASubprogram()
         Lathe.Ready(4, True)
-        Dim subs As New Dictionary(Of String, String)
-        subs("O0005") = "G00 X84 Z-5" & vbCrLf & "G00 X70" & vbCrLf & "G00 X84" & vbCrLf & "M99"
-        Dim m = Lathe.Run(Lathe.Lines("#1 = 0", "N10 #1 = #1 + 1", "IF [#1 LT 3] GOTO 10", "M98 P0005", "G00 X90 Z10"), subs)
+        Dim m = Lathe.Run(Lathe.Lines("#1 = 0", "N10 #1 = #1 + 1", "IF [#1 LT 3] GOTO 10", "M98 P0005", "G00 X90 Z10"),
+                          Lathe.File("O0005", "G00 X84 Z-5", "G00 X70", "G00 X84", "M99"))
         Assert.Empty(m)
         Assert.Equal(3, hzV(1))
         Assert.Equal(90, moveType.Dnow, 1)

@@ -73,6 +73,13 @@ Module Lathe
         Return String.Join(vbLf, l)
     End Function
 
+    ''' <summary>A program file of these lines, by its name, for Run to write beside the program.</summary>
+    Function File(ByVal name As String, ByVal ParamArray l() As String) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        d(name) = String.Join(vbCrLf, l)
+        Return d
+    End Function
+
     ''' <summary>
     ''' Runs a program in automatic mode as the runner does, from a file in a fresh folder (where its
     ''' subprogram files may be written first). Returns the messages shown.
