@@ -256,7 +256,7 @@ Public Class ClsG71_Sms
 
 
             frmMain.frmPrg_sub = New frmPrg(fullname)
-            Dim prgs() As String = Split(frmMain.frmPrg_sub.prgLines, vbCrLf)
+            Dim prgs() As String = Split(Replace(frmMain.frmPrg_sub.prgLines, vbCrLf, vbLf), vbLf)
             ReDim G71Data_1(UBound(prgs))
 
             G71Data_1(0).Ln = moveType.Lnow

@@ -26,6 +26,7 @@ Public Class frmMain
     Public Shared Dref, Lref As Single '刀具参考点直径
 
     Private lastKeyCode As Short '上面一键码
+    Private running As Short, quitting As Boolean ' Run's clicks on the way (单段 nests them); ext waits for them
 
 
     Private Sub m11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m11.Click
@@ -154,6 +155,10 @@ Public Class frmMain
         ' fails to dispose or close.
         On Error Resume Next
         Dim i As Integer
+        ' A run, or its wait in 单段 or 暂停, stops as at an emergency stop; the forms close once
+        ' Run's click has returned, which calls ext again.
+        Esp = True : m_Pause = False : quitting = True
+        If running > 0 Then Exit Sub
         Form2.Dispose()
         frmTool.Dispose()
         frmLathe.Dispose()
@@ -284,6 +289,7 @@ Public Class frmMain
     End Sub
 
     Private Sub Command4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Command4.Click
+        running += 1
 
         ' The workpiece is redrawn before a run only when the Form2 option is checked, never in
         ' MDI mode and never while a program is running.
@@ -374,6 +380,8 @@ Public Class frmMain
 
                 End If
         End Select
+        running -= 1
+        If quitting Then ext()
         
     End Sub
     Private Sub Command6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Command6.Click

@@ -101,8 +101,9 @@ er1:
         Dim nc
         Dim speedTime As Short
         Try
-            prgLns = Split(prgLines, vbCrLf)
+            prgLns = Split(Replace(prgLines, vbCrLf, vbLf), vbLf)
             isRunning = True
+            Dim callerG98 As String = Line_Gsk980.mG_98, callerF As Single = Line_Gsk980.mF
             Select Case My.Settings.nctype
                 Case 0
                     nc = New Line_Gsk980()
@@ -131,6 +132,13 @@ er1:
                     nc = New Line_Gsk980
                     Line_Gsk980.mG_98 = "98"
             End Select
+            ' The defaults above belong to a main program: a subprogram keeps its caller's feed mode
+            ' and feed, and a main program starts with no cycle state left from an earlier run.
+            If Line_Gsk980.M98 Then
+                Line_Gsk980.mG_98 = callerG98 : Line_Gsk980.mF = callerF
+            Else
+                Line_Gsk980.G7X = 0 : Line_Gsk980.isG70 = False : ClsG71.outG71 = False : ClsG71.outG72 = False
+            End If
             ln = nc
             frmMain.Focus()
             ' runNumber is a Short. A program whose UBound exceeds 32767 raises an overflow, which
@@ -149,7 +157,7 @@ er1:
                 Else
                     nc.cmdline = prgLns(runNumber)
                     If runNumber = 0 Then
-                        frmMain.TextBox2.Text = vbCrLf & prgLns(runNumber) & vbCrLf & prgLns(runNumber + 1)
+                        frmMain.TextBox2.Text = vbCrLf & prgLns(runNumber) & vbCrLf & If(UBound(prgLns) > 0, prgLns(runNumber + 1), "")
                         frmMain.lblLine.Text = prgLns(runNumber)
                     End If
                     If (runNumber > 0) And (runNumber < UBound(prgLns)) Then
@@ -157,7 +165,7 @@ er1:
                         frmMain.lblLine.Visible = True
                         frmMain.lblLine.Text = prgLns(runNumber)
                     End If
-                    If runNumber = UBound(prgLns) Then
+                    If runNumber = UBound(prgLns) And runNumber > 0 Then
                         frmMain.TextBox2.Text = prgLns(runNumber - 1) & vbCrLf & prgLns(runNumber)
                         frmMain.lblLine.Visible = False
                     End If

@@ -178,7 +178,7 @@ Public Class JobTests
     <Fact>
     Sub RunsStopOnBadData()
         Lathe.Ready(0)
-        Dim m = Lathe.Run(Lathe.Lines("G00 X70 Z2", "G32 Z-30 F2"))
+        Dim m = Lathe.Run(Lathe.Lines("G00 X70 Z2 S0", "G32 Z-30 F2"))
         Assert.Equal("车螺纹必须有适当的主轴转速。", m(0))
         Assert.Equal(2, moveType.Lnow, 1)
         m = Lathe.Run(Lathe.Lines("G00 X40 Z2", "G02 X80 Z-40 R5"))

@@ -49,9 +49,6 @@ Module Lathe
         My.Settings.nctype = nc : ncType = nc
         highSpeed = Not draw : speedStep = 0 : scrawSpeed = 0.01
         Esp = False : dataErr = False : endPrg = False : m_Pause = False
-        ' A new start clears what earlier runs leave in the interpreters' shared state.
-        Line_Gsk980.G7X = 0 : Line_Gsk980.M98 = False : Line_Gsk980.mS = 0 : Line_Gsk980.isG70 = False
-        ClsG71.outG71 = False : ClsG71.outG72 = False : line_Siemens.UW = False
         Stock(80, 160)
         If Not frmMain.Ready Then f.Command2.PerformClick()
         f._Option1_0.Checked = True

@@ -49,4 +49,84 @@ Public Class RunnerTests
         Assert.Equal(-10, moveType.Lnow, 1)
         p.Close()
     End Sub
+
+    <Fact>
+    Sub RunAfterAnEmergencyStopInG71RoughsAgain()
+        Dim f As frmMain = Lathe.Ready(0, True)
+        Dim prg As String = Lathe.Lines("T0101", "M03 S500", "G00 X82 Z2", "G71 U2 R1", "G71 P10 Q20 U0.5 W0.2 F100", "N10 G00 X40",
+                                        "G01 Z-30", "X60 Z-60", "N20 X82", "G70 P10 Q20", "G00 X100 Z50", "M30")
+        Dim t As New Timer With {.Interval = 20}
+        AddHandler t.Tick, Sub()
+                               If Line_Gsk980.G7X = 71 And Not Esp Then f.Command3.PerformClick() : t.Stop()
+                           End Sub
+        t.Start()
+        Lathe.Run(prg)
+        t.Dispose()
+        Assert.StartsWith("程序紧急停止", f.TextBox2.Text)
+        f.Command3.PerformClick()
+        Lathe.Stock(80, 160)
+        f.Command1.PerformClick()
+        Assert.Empty(Lathe.Run(prg))
+        Assert.Equal(100, moveType.Dnow, 1)
+        Assert.Equal(50, moveType.Lnow, 1)
+        Assert.Equal(Lathe.Cut, Lathe.Pixel(50, -10))
+    End Sub
+
+    <Fact>
+    Sub ProgramAndContourFilesWithLfRunEveryLine()
+        Lathe.Ready(3, True)
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "KONTUR.SPF"), Lathe.Lines("G1 X40 Z0", "Z-30", "X42"))
+        IO.File.WriteAllText(IO.Path.Combine(dir, "MAIN"), Lathe.Lines("G0 X84 Z2", "_CNAME=""KONTUR""", "R105=1 R106=0.5 R108=2 R110=1 R111=0.2", "LCYC95", "G0 X90 Z10", ""))
+        Dim p As New frmPrg(IO.Path.Combine(dir, "MAIN"))
+        Lathe.Main().frmPrg1 = p
+        Assert.Empty(Lathe.Messages(Sub() p.runPrg()))
+        Assert.Equal(90, moveType.Dnow, 1)
+        Assert.Equal(10, moveType.Lnow, 1)
+        Assert.Equal(Lathe.Cut, Lathe.Pixel(45, -20))
+        Assert.Equal(Lathe.Black, Lathe.Pixel(38, -20))
+    End Sub
+
+    <Fact>
+    Sub OneLineProgramRuns()
+        Lathe.Ready(0)
+        Assert.Empty(Lathe.Run("G00 X60 Z2"))
+        Assert.Equal(60, moveType.Dnow, 1)
+        Assert.Equal(2, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub SubprogramKeepsTheCallersFeedMode()
+        Lathe.Ready(4)
+        Dim m = Lathe.Run(Lathe.Lines("T0101", "M03 S500", "G98", "G00 X82 Z2", "G01 X70 F100", "Z-20", "G00 X82 Z2", "M98 P0011", "G00 X100 Z50", "M30"),
+                          Lathe.File("O0011", "G01 X66 F80", "Z-15", "G00 X82", "Z2", "M99"))
+        Assert.Empty(m)
+        Assert.Equal(100, moveType.Dnow, 1)
+        Assert.Equal(50, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub ExitEndsARunWaitingInSingleStep()
+        Dim f As frmMain = Lathe.Ready(0)
+        f._Option1_2.Checked = True
+        f.frmPrg1 = New frmPrg With {.prgLines = Lathe.Lines("G00 X90 Z2", "G00 X85"), .prgFileName = "temp"}
+        Dim exited As Boolean, ticks As Integer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               If exited Then ticks += 1
+                               If Not exited And f.frmPrg1.Waiting Then exited = True : f.mend.PerformClick()
+                               ' A run that 退出 left waiting is let go here, and the test fails.
+                               If ticks = 60 Then Esp = True
+                           End Sub
+        t.Start()
+        Dim m = Lathe.Messages(Sub() f.Command4.PerformClick())
+        t.Dispose()
+        Assert.True(exited And f.IsDisposed)
+        ' The quit that 退出 posts closes a message box at once: a run ended by an error stays isRunning.
+        Assert.False(f.frmPrg1.isRunning)
+        Assert.True(ticks < 60)
+        Assert.Empty(m)
+        Lathe.AfterExit()
+    End Sub
 End Class
