@@ -260,7 +260,7 @@ Skip_G00_G03:
                 Case 76
                     Dim clsG76_1 As New ClsG76() : clsG76_1.main() : G7X = 0
                     If Not M98 Then frmMain.frmPrg1.runNumber += 1
-                    If M98 Then frmMain.frmPrg1.runNumber = frmMain.frmPrg_sub.runNumber + 1
+                    If M98 Then frmMain.frmPrg_sub.runNumber += 1
             End Select
         End If
         If isG70 Then

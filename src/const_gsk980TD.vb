@@ -482,9 +482,12 @@ Public Class ClsG76
     Public Overridable Sub main()
         Dim cmdRunLines() As String
         Dim cmdRunLines2() As String
-        cmdRunLines = Split(frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber), " ")
-        ' Parameters span two lines: P, Q, R on the current one, X, Z, R, P, Q, F on the next.
-        cmdRunLines2 = Split(frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber + 1), " ")
+        ' Parameters span two lines: P, Q, R on the current one, X, Z, R, P, Q, F on the next;
+        ' under M98 both are taken from the subprogram.
+        Dim prg As frmPrg = frmMain.frmPrg1
+        If M98 Then prg = frmMain.frmPrg_sub
+        cmdRunLines = Split(prg.prgLns(prg.runNumber), " ")
+        cmdRunLines2 = Split(prg.prgLns(prg.runNumber + 1), " ")
         D0 = moveType.Dnow
         L0 = moveType.Lnow
         Dim str1 As String

@@ -185,6 +185,8 @@ Public Class simperG
                     Me.TextBox1.Text = "(西门子没有单一固定循环指令。)"
                 End If
         End Select
+        ' A FANUC 0i run starts in G99 (feed per revolution); the demos feed per minute.
+        If ncType = 4 And Me.ListBox1.Text <> "" Then Me.TextBox1.Text = "G98" + vbCrLf + Me.TextBox1.Text
         ' Green means the text shown has not yet been passed on; Button1_Click turns it pink.
         Me.Button1.BackColor = Color.Lime
     End Sub

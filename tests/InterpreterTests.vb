@@ -104,4 +104,41 @@ Public Class InterpreterTests
         Assert.Equal(Lathe.Cut, Lathe.Pixel(45, -20))
         Assert.Equal(Lathe.Black, Lathe.Pixel(38, -20))
     End Sub
+
+    <Fact>
+    Sub Gsk980G76InASubprogramReadsItsOwnLines()
+        Lathe.Ready(0, True)
+        Dim m = Lathe.Run(Lathe.Lines("T0202", "M03 S400", "G00 X60 Z4", "M98 P0006", "G00 X100 Z50", "M30"),
+                          Lathe.File("O0006", "O0006", "G00 X60 Z4", "G76 P020060 Q50 R0.1", "G76 X37.4 Z-30 P1300 Q400 F2", "M99"))
+        Assert.Empty(m)
+        Assert.Equal(100, moveType.Dnow, 1)
+        Assert.Equal(50, moveType.Lnow, 1)
+        Assert.Equal(Lathe.Cut, Lathe.Pixel(44, -15))
+        Assert.Equal(Lathe.Black, Lathe.Pixel(34, -15))
+    End Sub
+
+    <Fact>
+    Sub HncIfJoinsTwoComparisonsWithAndOr()
+        Lathe.Ready(2)
+        Dim m = Lathe.Run(Lathe.Lines("G00 X90 Z2", "#1 = 5", "#2 = 2", "IF [#1 GT 3] AND [#2 LT 5]", "G00 X70", "ENDIF",
+                                      "IF [#1 LT 3] OR [#2 GT 5]", "G00 X60", "ENDIF", "IF [#1 GT 3]", "G00 Z-1", "ENDIF"))
+        Assert.Empty(m)
+        Assert.Equal(70, moveType.Dnow, 1)
+        Assert.Equal(-1, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub DemoRunsInFanuc0i()
+        Dim f As frmMain = Lathe.Ready(4)
+        Dim g As simperG = My.MyProject.Forms.simperG
+        g.Show()
+        g.ListBox1.SelectedItem = "G02演示"
+        g.Button1.PerformClick()
+        f._Option1_3.Checked = True
+        Assert.Empty(Lathe.Messages(Sub() f.Command4.PerformClick()))
+        Assert.Equal(90, moveType.Dnow, 1)
+        Assert.Equal(50, moveType.Lnow, 1)
+        g.Close()
+    End Sub
 End Class
+
