@@ -30,6 +30,7 @@ Public Class Form2
             ' The axis lies at mid-height and Z0 is the right face of the stock.
             .offHD = h / 2 / .per
             .offL = .bLn
+            .clstool1.setTools()
             .drawWk()
         End With
         Me.Hide()

@@ -25,7 +25,8 @@ Public Class ClsTool
         setTools()
     End Sub
     ''' <summary>
-    ''' Builds the outline of each type in selTools from the sizes, in pixels from the tip at (0, 0).
+    ''' Builds the outline of each type in selTools from the sizes in mm, in pixels at the stock's
+    ''' scale (frmMain.per) from the tip at (0, 0).
     ''' Larger y is farther from the axis: outer tools reach away from it, inner ones towards it.
     ''' </summary>
     Sub setTools()
@@ -46,7 +47,7 @@ Public Class ClsTool
             toolData1(i).Name = selTools(i)
             ReDim toolData1(i).ArData(6)
             For k As Short = 0 To 6
-                toolData1(i).ArData(k) = New Point(d(i)(2 * k), d(i)(2 * k + 1))
+                toolData1(i).ArData(k) = New Point(d(i)(2 * k) * frmMain.per, d(i)(2 * k + 1) * frmMain.per)
             Next
         Next
     End Sub

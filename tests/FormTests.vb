@@ -42,6 +42,15 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Sub ToolsCutAtTheStockScale()
+        Lathe.Ready(0, True)
+        Lathe.Run(Lathe.Lines("M03 S1500 T0101", "G00 X50 Z2", "G01 Z-70 F150", "G01 X70", "G01 Z-150", "G01 X81", "G00 X90 Z50", "M30"))
+        Assert.Equal(Lathe.Cut, Lathe.Pixel(78, -30))
+        Assert.Equal(Lathe.Cut, Lathe.Pixel(52, -30))
+        Assert.Equal(Lathe.Black, Lathe.Pixel(46, -30))
+    End Sub
+
+    <Fact>
     Sub FrmToolSizesChangeTheOutline()
         Dim f As frmMain = Lathe.Ready(0, True)
         Dim t As frmTool = My.MyProject.Forms.frmTool
@@ -50,7 +59,7 @@ Public Class FormTests
         Try
             t.txtL1.Text = "50"
             t.Button1.PerformClick()
-            Assert.Equal(50, f.clstool1.toolData1(0).ArData(3).Y)
+            Assert.Equal(CInt(50 * frmMain.per), f.clstool1.toolData1(0).ArData(3).Y)
             Dim tip As New Point(CInt((moveType.Lnow + frmMain.offL) * frmMain.per), CInt((moveType.Dnow / 2 + frmMain.offHD) * frmMain.per))
             Assert.Equal(Color.Red.ToArgb(), frmMain.bm.GetPixel(tip.X + 5, tip.Y + 40).ToArgb())
         Finally
