@@ -91,7 +91,7 @@ Module Lathe
         End If
         Dim p As New frmPrg
         p.prgFileName = IO.Path.Combine(dir, "MAIN")
-        p.prgLines = program.Replace(vbLf, vbCrLf)
+        p.prgLines = program
         Main().frmPrg1 = p
         Return Messages(Sub() p.runPrg())
     End Function

@@ -75,13 +75,8 @@ Public Class RunnerTests
     <Fact>
     Sub ProgramAndContourFilesWithLfRunEveryLine()
         Lathe.Ready(3, True)
-        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(dir)
-        IO.File.WriteAllText(IO.Path.Combine(dir, "KONTUR.SPF"), Lathe.Lines("G1 X40 Z0", "Z-30", "X42"))
-        IO.File.WriteAllText(IO.Path.Combine(dir, "MAIN"), Lathe.Lines("G0 X84 Z2", "_CNAME=""KONTUR""", "R105=1 R106=0.5 R108=2 R110=1 R111=0.2", "LCYC95", "G0 X90 Z10", ""))
-        Dim p As New frmPrg(IO.Path.Combine(dir, "MAIN"))
-        Lathe.Main().frmPrg1 = p
-        Assert.Empty(Lathe.Messages(Sub() p.runPrg()))
+        Dim contour As New Collections.Generic.Dictionary(Of String, String) From {{"KONTUR.SPF", Lathe.Lines("G1 X40 Z0", "Z-30", "X42")}}
+        Assert.Empty(Lathe.Run(Lathe.Lines("G0 X84 Z2", "_CNAME=""KONTUR""", "R105=1 R106=0.5 R108=2 R110=1 R111=0.2", "LCYC95", "G0 X90 Z10", ""), contour))
         Assert.Equal(90, moveType.Dnow, 1)
         Assert.Equal(10, moveType.Lnow, 1)
         Assert.Equal(Lathe.Cut, Lathe.Pixel(45, -20))
