@@ -124,4 +124,23 @@ Public Class RunnerTests
         Assert.Empty(m)
         Lathe.AfterExit()
     End Sub
+
+    <Fact>
+    Sub NestedSubprogramsReturnToTheirCallers()
+        Dim f As frmMain = Lathe.Ready(0)
+        Dim files = Lathe.File("O0003", "O0003", "G01 X76 F100", "M98 P0004", "G00 X82 Z2", "M99")
+        files("O0004") = Lathe.Lines("O0004", "G01 Z-20", "G00 X82", "M99")
+        ' A run that starts the main program again without end is stopped here, and the test fails.
+        Dim t As New Timer With {.Interval = 10000}
+        AddHandler t.Tick, Sub()
+                               t.Stop() : f.Command3.PerformClick()
+                           End Sub
+        t.Start()
+        Dim m = Lathe.Run(Lathe.Lines("T0101", "M03 S600", "G00 X82 Z2", "M98 P20003", "G00 X100 Z50", "M30"), files)
+        t.Dispose()
+        Assert.False(Esp)
+        Assert.Empty(m)
+        Assert.Equal(100, moveType.Dnow, 1)
+        Assert.Equal(50, moveType.Lnow, 1)
+    End Sub
 End Class
