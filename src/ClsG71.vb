@@ -34,9 +34,12 @@ Public Class ClsG71
     Public Overridable Sub main()
         Dim scrLns1() As String, scrLns2() As String
         ' The cycle takes two lines: this one carries U, W, R and F, and the next carries U, W, P
-        ' and Q. A double space gives an empty word, and Chars(0) then throws.
-        scrLns1 = Split(frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber))
-        scrLns2 = Split(frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber + 1))
+        ' and Q. Under M98 both, and the contour, are taken from the subprogram. Empty words from
+        ' a double space are skipped.
+        Dim prg As frmPrg = frmMain.frmPrg1
+        If Line_Gsk980.M98 Then prg = frmMain.frmPrg_sub
+        scrLns1 = Split(prg.prgLns(prg.runNumber))
+        scrLns2 = Split(prg.prgLns(prg.runNumber + 1))
 
         D0 = moveType.Dnow : L0 = moveType.Lnow
 
@@ -45,6 +48,7 @@ Public Class ClsG71
         Dim myPrgLns() As String
         Dim i As Short, Pmas As Short, chrO As Char, tempS As String
         For i = 0 To UBound(scrLns1)
+            If scrLns1(i) = "" Then Continue For
             chrO = scrLns1(i).Chars(0) : tempS = scrLns1(i).Substring(1)
             Select Case chrO.ToString
                 Case "U" : U1 = CType(tempS, Single)
@@ -56,6 +60,7 @@ Public Class ClsG71
             End Select
         Next
         For i = 0 To UBound(scrLns2)
+            If scrLns2(i) = "" Then Continue For
             chrO = scrLns2(i).Chars(0) : tempS = scrLns2(i).Substring(1)
             Select Case chrO.ToString
                 Case "U" : U2 = CType(tempS, Single)
@@ -72,7 +77,7 @@ Public Class ClsG71
 
         ' Holds endN - startN + 1 entries, one per line from P to Q inclusive.
         ReDim G71Data_1(endN - startN)
-        myPrgLns = frmMain.frmPrg1.prgLns
+        myPrgLns = prg.prgLns
 
         tempS = CType(Line_Gsk980.G7X, String)
         ' G7X is cleared and isPQ set only while the contour lines are parsed. G7X is restored
@@ -145,7 +150,8 @@ Public Class ClsG71
 
         tmpObj = frmMain.frmPrg1.runNumber
         ' Execution resumes from the Q line, because the contour lines have been consumed here.
-        frmMain.frmPrg1.runNumber = endN : outG71 = True
+        If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = endN Else frmMain.frmPrg1.runNumber = endN
+        outG71 = True
     End Sub
 
     Public Sub G70()
@@ -184,9 +190,9 @@ Public Class ClsG71
     End Function
     Public Overridable Function calZ(ByVal y As Single) As Single
         Dim j As Short
-        ' A pass beyond the last contour diameter runs to the contour's end Z.
+        ' A pass beyond the last contour diameter runs to the contour's end Z; the caller adds W2.
         If y < G71Data_1(UBound(G71Data_1)).Dn And Inside Or y > G71Data_1(UBound(G71Data_1)).Dn And Not Inside Then
-            Return G71Data_1(UBound(G71Data_1)).Ln + W2
+            Return G71Data_1(UBound(G71Data_1)).Ln
         End If
         For j = 1 To UBound(G71Data_1)
             If (y >= G71Data_1(j).Dn And Inside) Or (y <= G71Data_1(j).Dn And Not Inside) Then

@@ -19,7 +19,10 @@ Public Class ClsG71_Hnc
     Dim markAu() As Short
 
     Overrides Sub main()
-        Dim cmdLines() As String = Split(frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber))
+        ' Under M98 the cycle line and its contour are taken from the subprogram.
+        Dim prg As frmPrg = frmMain.frmPrg1
+        If Line_Gsk980.M98 Then prg = frmMain.frmPrg_sub
+        Dim cmdLines() As String = Split(prg.prgLns(prg.runNumber))
         Dim t As String
         Dim auUpper As Short
         D0 = moveType.Dnow
@@ -41,7 +44,7 @@ Public Class ClsG71_Hnc
                 Case "Z"c '到L
                     W2 = t
                 Case "R"c
-                    R1 = CInt(t)
+                    R1 = t
                 Case "P"c  '运行起止
                     Pn = "N" & t
                 Case "Q"c
@@ -58,7 +61,7 @@ Public Class ClsG71_Hnc
         endN = findN(Qn)
         '储存G71程序的数据
         ReDim G71Data_1(endN - startN)
-        Dim all_prg() As String = frmMain.frmPrg1.prgLns
+        Dim all_prg() As String = prg.prgLns
         ReDim G71Data_1(endN - startN)
         Dim cmdCode As New lineCode
         For i As Short = startN To endN
@@ -416,7 +419,7 @@ Public Class ClsG71_Hnc
                 ' This picks the mark-1 point with the largest Dn in the groove. If none is found,
                 ' it falls back to the last point with a positive Dn.
                 For j As Short = beginAu + 1 To endAu - 1
-                    If markAu(j) = 1 Then d = G71Data_1(j).Dn
+                    If markAu(j) = 1 Then d = G71Data_1(j).Dn Else d = 0
                     If d > minD Then
                         minD = d
                         minDNum = j
@@ -473,13 +476,13 @@ Public Class ClsG71_Hnc
     Overrides Function calZ(ByVal y As Single) As Single
         If G71Au Then
             If y > dMax Then
-                calZ = G71Data_1(UBound(G71Data_1)).Ln + W2
+                calZ = G71Data_1(UBound(G71Data_1)).Ln
                 calZ = calZ
                 Exit Function
             End If
         Else
             If (y < G71Data_1(UBound(G71Data_1)).Dn And Inside) Or (y > G71Data_1(UBound(G71Data_1)).Dn And Not Inside) Then
-                calZ = G71Data_1(UBound(G71Data_1)).Ln + W2
+                calZ = G71Data_1(UBound(G71Data_1)).Ln
                 calZ = calZ
                 Exit Function
             End If

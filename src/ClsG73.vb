@@ -18,7 +18,7 @@ Public Class ClsG73
             Inside = True
         End If
 
-        moveType.mvType = 00 : moveType.Dnext = D0 + 2 * U1 : moveType.Lnext = L0 + W1
+        moveType.mvType = 00 : moveType.Dnext = D0 + 2 * U1 : moveType.Lnext = L0 + W1 : moveType.main()
         q = U1 / R1
         t = W1 / R1
 
@@ -41,7 +41,8 @@ Public Class ClsG73
         moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
         tmpObj = frmMain.frmPrg1.runNumber
-        frmMain.frmPrg1.runNumber = endN : outG71 = True
+        If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = endN Else frmMain.frmPrg1.runNumber = endN
+        outG71 = True
     End Sub
 
 End Class

@@ -27,7 +27,7 @@ Public Class Line_Fanuc
             ' first character.
             If LineAr(i) = "" Then GoTo suiv1
             ' Control-flow lines carry no axis words, so the rest of the line is skipped.
-            If LineAr(i) = "WHILE" Or Strings.Left(LineAr(i), 3) = "ENDW" Or LineAr(i) = "IF" Or Strings.Left(LineAr(i), 4) = "GOTO" Then Exit Sub
+            If LineAr(i) = "WHILE" Or Strings.Left(LineAr(i), 3) = "END" Or LineAr(i) = "IF" Or Strings.Left(LineAr(i), 4) = "GOTO" Then Exit Sub
 
             value = LineAr(i).Substring(1)
 
@@ -157,7 +157,7 @@ suiv1:
         For i = 0 To UBound(LineAr)
             tmp = LineAr(i)
             If tmp = "M98" Then
-                If Strings.Left(LineAr(i + 1), 1) = "P" Then
+                If i < UBound(LineAr) AndAlso Strings.Left(LineAr(i + 1), 1) = "P" Then
                     subPrgName_2 = LineAr(i + 1).Substring(1)
                     ' The length counts the leading P. Longer than five means the leading digits
                     ' are the repeat count and the last four are the name, so P30010 gives 3 runs
@@ -228,7 +228,7 @@ suiv1:
             End If
 
             '宏固定循环G32,G92螺纹数据
-            If mG_1 = "32" Or mG_1 = "92" Then
+            If (mG_1 = "32" Or mG_1 = "92") And tmp <> "" Then
                 If LineAr(i)(0) = "F" Then moveType.Fm = LineAr(i).Substring(1)
                 If LineAr(i)(0) = "I" Then moveType.Fm = 25.4 / CSng(LineAr(i).Substring(1))
             End If
@@ -236,6 +236,8 @@ suiv1:
 
         For i = 0 To UBound(LineAr)
             tmp = LineAr(i)
+            ' Empty words from doubled spaces are skipped, as doCmdLine skips them.
+            If tmp = "" Then Continue For
             If tmp <> "M98" And tmp <> "M99" Then
                 If tmp = "G26" Or tmp = "G27" Or tmp = "G29" Then
                 End If

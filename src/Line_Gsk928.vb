@@ -128,14 +128,14 @@ Public Class Line_Gsk928
                             moveType.Dnext = mD + mR
                         End If
                         X3 = moveType.Dnow : Z3 = moveType.Lnow
-                        moveType.mvType = mvG00 : moveType.Lnext = moveType.Lnow
-                        moveType.main() : If Esp Then Exit Sub
-                        moveType.mvType = 4
-                        moveType.mS = mS
                         If mS <= 0 Then
                             MsgBox("车螺纹必须有适当的主轴转速。")
                             Return
                         End If
+                        moveType.mvType = mvG00 : moveType.Lnext = moveType.Lnow
+                        moveType.main() : If Esp Then Exit Sub
+                        moveType.mvType = 4
+                        moveType.mS = mS
                         moveType.Lnext = mL : moveType.Dnext = mD
 
                         moveType.main() : If Esp Then Exit Sub

@@ -49,8 +49,8 @@ Public Class Line_Gsk980
                         If ncType = 0 Or ncType = 5 Or ncType = 6 Then strValue = CInt(Signal.Substring(1))
                         If ncType = 2 Or ncType = 4 Then
                             ' For ncType 2 and 4 the outer brackets are stripped and the
-                            ' expression is evaluated by myCal.
-                            Signal = Mid(Signal, 2, Signal.Length - 2)
+                            ' expression is evaluated by myCal; a plain "#12" is evaluated as is.
+                            If Left(Signal, 1) = "[" Then Signal = Mid(Signal, 2, Signal.Length - 2)
                             Dim temp_Mycal As New myCal
                             temp_Mycal.strFamular = Signal
                             temp_Mycal.calMain()
@@ -109,11 +109,12 @@ Public Class Line_Gsk980
             Case "01", "1" : mG_1 = "01"
             Case "02", "2" : mG_1 = "02"
             Case "03", "3" : mG_1 = "03"
-            Case "32", "33", "90", "92", "94" : mG_1 = Gcode
+            Case "32", "33", "90", "92" : mG_1 = Gcode
             Case "80", "81", "82" : mG_1 = Gcode
             Case "98", "99" : mG_98 = Gcode
             Case "94", "95"
-                If ncType = 2 Or ncType = 3 Then mG_98 = Gcode
+                ' In ncType 2 and 3, G94 and G95 are feed modes; elsewhere G94 is the face cycle.
+                If ncType = 2 Or ncType = 3 Then mG_98 = Gcode Else If Gcode = "94" Then mG_1 = Gcode
             Case "71", "72", "73", "75", "76" : G7X = CInt(Gcode)
             Case "70" : isG70 = True
             Case "65"
@@ -140,7 +141,7 @@ Public Class Line_Gsk980
         For y As Short = 0 To UBound(LineAr)
             Select Case LineAr(y)
                 Case "M98"
-                    If Left(LineAr(y + 1), 1) = "P" Then
+                    If y < UBound(LineAr) AndAlso Left(LineAr(y + 1), 1) = "P" Then
                         Dim Signal As String = LineAr(y + 1).Substring(1)
                         Select Case LineAr(y + 1).Length()
                             ' A P word longer than five characters holds a repeat count before the
@@ -160,7 +161,7 @@ Public Class Line_Gsk980
                     If M98 = False Then frmMain.frmPrg1.runNumber = -1 ' 執行下一行
             End Select
 
-            If mG_1 = "32" Or mG_1 = "92" Then
+            If (mG_1 = "32" Or mG_1 = "92") And LineAr(y) <> "" Then
                 If LineAr(y)(0) = "F" Then Fm = CSng(LineAr(y).Substring(1))
                 If LineAr(y)(0) = "I" Then Fm = CSng(25.4 / CSng(LineAr(y).Substring(1)))
             End If
@@ -290,6 +291,8 @@ Skip_G00_G03:
         End If
         Dim Dnow_old As Single = Dnow
         Dim Lnow_old As Single = Lnow
+        ' The spindle speed is checked before any move, so the tool stays at its start point.
+        If mS <= 0 Then MsgBox("车螺纹必须有适当的主轴转速。") : Exit Sub
 
         mvType = 0 ' Do G00
         Lnext = Lnow
@@ -297,9 +300,6 @@ Skip_G00_G03:
 
         mvType = 4
         moveType.mS = mS  ' 設為主軸轉速
-        ' This check comes after the first rapid move, so the tool has already moved when it
-        ' fails.
-        If mS <= 0 Then MsgBox("车螺纹必须有适当的主轴转速。") : Exit Sub
 
         Lnext = mL : Dnext = mD
         moveType.main() : If Esp Then Exit Sub

@@ -63,7 +63,7 @@ Public Class MacroHz
                 Case "WHILE"
                     ' Records the WHILE line so DoEndW can jump back to one line before it and
                     ' test the condition again.
-                    firstP_W = frmMain.frmPrg1.runNumber
+                    If Line_Gsk980.M98 Then firstP_W = frmMain.frmPrg_sub.runNumber Else firstP_W = frmMain.frmPrg1.runNumber
                     DoWhile()
                     isMcr = True
                     Exit Sub
@@ -142,9 +142,9 @@ Public Class MacroHz
                 ' An ELSE found after the ENDIF belongs to a later block, so a false condition
                 ' then jumps straight to ENDIF.
                 If firstP > 0 And firstP < secondP Then
-                    frmMain.frmPrg1.runNumber = firstP
+                    If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = firstP Else frmMain.frmPrg1.runNumber = firstP
                 Else
-                    frmMain.frmPrg1.runNumber = secondP
+                    If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = secondP Else frmMain.frmPrg1.runNumber = secondP
                 End If
                 ' Remembers which branch ran. DoElse reads it to skip the ELSE part after a true
                 ' condition.
@@ -157,7 +157,7 @@ Public Class MacroHz
     End Sub
     Public Shared Sub DoElse()
         If isLoop_if Then
-            frmMain.frmPrg1.runNumber = secondP
+            If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = secondP Else frmMain.frmPrg1.runNumber = secondP
         Else
         End If
     End Sub
@@ -218,7 +218,7 @@ Public Class MacroHz
                 Return j
             ElseIf Left(str(0), 3) = NMark Then
                 Return j
-            ElseIf Left(str(0), 1) = "N" Then
+            ElseIf Left(str(0), 1) = "N" And UBound(str) > 0 Then
                 If str(1) = NMark Then
                     Return j
                 ElseIf Left(str(1), 3) = NMark Then

@@ -98,6 +98,7 @@ Public Class ClsG65
 
             Qvalue = hzV(Qnumber)
         ElseIf Left(cmdLine(i + 2), 3) = "Q-#" Then
+            TDa = (CInt(Right(cmdLine(i + 2), 3)) \ 100) * 100
             Qnumber = CInt(Right(cmdLine(i + 2), 3)) - TDa
             Qvalue = -1 * hzV(Qnumber)
 
@@ -121,6 +122,7 @@ Public Class ClsG65
 
             Rvalue = hzV(Rnumber)
         ElseIf Left(cmdLine(i + 3), 3) = "R-#" Then
+            TDa = (CInt(Right(cmdLine(i + 3), 3)) \ 100) * 100
             Rnumber = CInt(Right(cmdLine(i + 3), 3)) - TDa
             Rvalue = -1 * hzV(Rnumber)
 

@@ -123,6 +123,7 @@ Public Class ClsG71_Sms
         L0 = moveType.Lnow
 
         getData()
+        If Esp Then Exit Sub
         U1 = hzV(108)
         R1 = hzV(110)
         U2 = hzV(106)
@@ -282,9 +283,9 @@ Public Class ClsG71_Sms
             End If
 
         Catch ex As Exception
-            ' On a read error the message is shown and the cycle goes on with whatever G71Data_1
-            ' holds.
+            ' On a read error the message is shown and the run stops.
             MsgBox(ex.Message.ToString)
+            Esp = True
         End Try
     End Sub
 
@@ -453,6 +454,10 @@ Public Class ClsG75_928
                     F2 = CInt(str1)
             End Select
         Next
+        ' As in ClsG75: a missing Z plunges at the current Z, and a missing E does not stop the
+        ' loop.
+        If L2 = 0 Then L2 = L0
+        If Q2 = 0 Then Q2 = 1
 
     End Sub
 

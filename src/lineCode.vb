@@ -26,7 +26,7 @@ Public Class lineCode
         R = 0 : C = 0
 
         For i As Short = 0 To UBound(lineA)
-            Select Case lineA(i)(0)
+            Select Case Left(lineA(i), 1)
                 Case "M", "G"
                     GM = lineA(i).Substring(1)
                 Case "X"

@@ -34,8 +34,9 @@ Public Class line_Hnc
             End If
             LineAr = Split(cmdLine, " ")
             For Ln = 0 To UBound(LineAr)
-                ' Each token must be nonempty, because character 0 is read from it. A double space
-                ' in the line breaks this.
+                ' Character 0 is read from each token, so empty tokens from a double space are
+                ' skipped.
+                If LineAr(Ln) = "" Then Continue For
                 If LineAr(Ln)(0) = "R" And mG_1 = "01" Then
                     XePx = LineAr(Ln).Substring(1)
                     G01_r(XePx)
@@ -177,12 +178,15 @@ Public Class line_Hnc
     End Sub
 
     ''' <summary>
-    ''' Cuts a chamfer of length cf at the corner between this G01 and the next program line. The
-    ''' next line must exist, because its X and Z decide the corner's direction.
+    ''' Cuts a chamfer of length cf at the corner between this G01 and the next program line (of
+    ''' the subprogram under M98). The next line must exist, because its X and Z decide the
+    ''' corner's direction.
     ''' </summary>
     Sub G01_c(ByVal cf As Single)
         Dim XpPx As Single, XpPy As Single
-        Dim xpstr As String = frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber + 1)
+        Dim prg As frmPrg = frmMain.frmPrg1
+        If M98 Then prg = frmMain.frmPrg_sub
+        Dim xpstr As String = prg.prgLns(prg.runNumber + 1)
         With New lineCode(xpstr)
             XpPx = .D
             XpPy = .L
@@ -248,7 +252,9 @@ Public Class line_Hnc
     ''' </summary>
     Sub G01_r(ByVal cf As Single)
         Dim XpPx As Single, XpPy As Single
-        Dim xpstr As String = frmMain.frmPrg1.prgLns(frmMain.frmPrg1.runNumber + 1)
+        Dim prg As frmPrg = frmMain.frmPrg1
+        If M98 Then prg = frmMain.frmPrg_sub
+        Dim xpstr As String = prg.prgLns(prg.runNumber + 1)
         With New lineCode(xpstr)
             XpPx = .D
             XpPy = .L

@@ -52,7 +52,7 @@ Public Class line_Siemens : Inherits line_Hnc
                     ts = adressGetValue(ts2)
                 End If
             End If
-            A2 = LineAr(i).Substring(2)
+            A2 = Mid(LineAr(i), 3)
             If Left(LineAr(i), 1) = "R" Then        'R参数
                 ' R12=5+R1 gives n=4, ns=12 and expression "5+R1", which is stored in hzV(12).
                 n = InStr(LineAr(i), "=")
@@ -75,11 +75,13 @@ Public Class line_Siemens : Inherits line_Hnc
                     If LineAr(i) = "G91" Then UW = True
 
                 Case "T"
-                    ' T0101 gives ts of length 4, so Tnext is "01". T1 also gives "01".
+                    ' T0101 gives ts of length 4, so Tnext is "01". T1 and T01 also give "01".
                     Select Case ts.Length - 1
                         Case 3 '工艺参数
                             Tnext = Left(ts, 2)
-                        Case 0, 1, 2
+                        Case 1
+                            Tnext = ts
+                        Case 0, 2
                             Tnext = "0" & Left(ts, 1)
                     End Select
                     ' The tool is changed only when it differs from the current tool.
@@ -108,8 +110,8 @@ Public Class line_Siemens : Inherits line_Hnc
                         Exit Sub
                     End If
                 Case "F"
-                    ' CInt rounds any fractional F or S value to a whole number.
-                    mF = CInt(ts)
+                    ' F may be fractional (feed per revolution); CInt rounds S to a whole number.
+                    mF = CSng(ts)
                 Case "S"
                     mS = CInt(ts)
             End Select
@@ -142,7 +144,8 @@ NextLine:
     ''' </summary>
     Private Function isSub(ByVal lnStr() As String) As Boolean
         If Right(lnStr(UBound(lnStr)), 1) = ":" Then Exit Function
-        If lnStr(0)(0) = "N" And IsNumeric(lnStr(0).Substring(1)) Then
+        If lnStr(0) = "" Then Exit Function
+        If lnStr(0)(0) = "N" And IsNumeric(lnStr(0).Substring(1)) And UBound(lnStr) > 0 Then
             If Left(lnStr(1), 4) = "LCYC" Then Exit Function
             Select Case UBound(lnStr)
                 Case 1
@@ -154,7 +157,7 @@ NextLine:
                             isSub = True
                         End If
                     End If
-                    If Not IsNumeric(lnStr(1)(1)) And lnStr(0) <> "GOTOB" And lnStr(0) <> "GOTOF" And lnStr(0) <> "RET" Then
+                    If Not IsNumeric(lnStr(1)(1)) And lnStr(1) <> "GOTOB" And lnStr(1) <> "GOTOF" And lnStr(1) <> "RET" Then
                         If Left(lnStr(2), 1) = "P" Then
                             isSub = True
                         End If
@@ -237,7 +240,7 @@ NextLine:
         Dim m_line As String
         For i As Short = 0 To UBound(LineAr)
             m_line = LineAr(i)
-            Select Case LineAr(i)(0)
+            Select Case Left(LineAr(i), 1)
                 Case "K"
                     moveType.Fm = CSng(LineAr(i).Substring(1))
                 Case "L"    'LCYC95
@@ -278,7 +281,7 @@ NextLine:
         Dim G01_toR As Single, G01_toC As Single
         For j As Short = 0 To UBound(LineAr)
             '注释
-            If Left(LineAr(j), 1) = ";" Then Exit Sub
+            If Left(LineAr(j), 1) = ";" Then Exit For
             If Left(LineAr(j), 4) = "RND=" And mG_1 = "01" Then
                 G01_toR = CSng(Right(LineAr(j), LineAr(j).Length - 4))
                 G01_r(G01_toR)

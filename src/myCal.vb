@@ -15,6 +15,7 @@ Class myCal
             Esp = True
             Exit Sub
         End If
+        eR = False
         addSpace()
         Dim strFmlT() As String
         strFmlT = Split(strFamular, Space(1))
@@ -31,11 +32,11 @@ Class myCal
             End If
             If VB.Left(strFml(i16), 2) = "-#" Then
                 K16 = VB.Right(strFml(i16), strFml(i16).Length - 2)
-                strFml(i16) = "-" & hzV(K16)
+                strFml(i16) = -hzV(K16)
             End If
             If VB.Left(strFml(i16), 3) = "- #" Then
                 L16 = VB.Right(strFml(i16), strFml(i16).Length - 3)
-                strFml(i16) = "-" & hzV(L16)
+                strFml(i16) = -hzV(L16)
             End If
             '------------------Ｒ号处理开始--------------------
             If ncType = 3 Then
@@ -45,11 +46,11 @@ Class myCal
                 End If
                 If VB.Left(strFml(i16), 2) = "-R" Then
                     N16 = VB.Right(strFml(i16), strFml(i16).Length - 2)
-                    strFml(i16) = "-" & hzV(N16)
+                    strFml(i16) = -hzV(N16)
                 End If
                 If VB.Left(strFml(i16), 3) = "- R" Then
                     O16 = VB.Right(strFml(i16), strFml(i16).Length - 3)
-                    strFml(i16) = "-" & hzV(O16)
+                    strFml(i16) = -hzV(O16)
                 End If
             End If
             '------------------Ｒ号处理结束--------------------
@@ -74,6 +75,7 @@ Class myCal
         Next
         If haveGH = False Then
             calN1_in(strFml)
+            If eR Then Exit Sub
             result = strFml(0)
         Else
             calN0()
@@ -128,6 +130,7 @@ STARTF:
             GoTo STARTF
         End If
         calN1_in(strFml)
+        If eR Then Exit Sub
         result = strFml(0)
         '------------------[]处理结束--------------------
     End Sub
@@ -316,13 +319,15 @@ STARTF:
         For J9 = 1 To Len(Fmla)
             If Mid(Fmla, J9, 1) = "+" Or Mid(Fmla, J9, 1) = "-" Or Mid(Fmla, J9, 1) = "*" Or Mid(Fmla, J9, 1) = "/" Then
                 If J9 > 1 Then
-                    ' A minus right after "(", "*" or "/" stays attached to its operand, so "2*-3"
-                    ' splits into "2", "*", "-3" and later passes read "-3" as one number, not an
-                    ' operator.
+                    ' A minus right after "(", "[", "*", "/" or a function name stays attached to
+                    ' its operand, so "2*-3" splits into "2", "*", "-3" and later passes read "-3"
+                    ' as one number, not an operator.
                     isMN = Mid(Fmla, J9, 1) = "-" And _
                           (Mid(Fmla, J9 - 1, 1) = "(" Or _
+                          Mid(Fmla, J9 - 1, 1) = "[" Or _
                           Mid(Fmla, J9 - 1, 1) = "*" Or _
-                          Mid(Fmla, J9 - 1, 1) = "/")
+                          Mid(Fmla, J9 - 1, 1) = "/" Or _
+                          VB.Right(TF2, 1) = Space(1))
                     If isMN Then
                         TF2 = TF2 & Mid(Fmla, J9, 1)
                     Else

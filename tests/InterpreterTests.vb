@@ -14,9 +14,12 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk980G65TakesANegatedVariableAsR()
         Lathe.Ready(0)
-        Dim m = Lathe.Run(Lathe.Lines("G65 H01 P#101 Q30", "G65 H01 P#102 Q5", "G65 H02 P#100 Q#101 R-#102"))
+        Dim m = Lathe.Run(Lathe.Lines("G65 H01 P#101 Q30", "G65 H01 P#102 Q5", "G65 H02 P#100 Q#101 R-#102",
+                                      "G65 H01 P#203 Q-#101", "G65 H03 P#204 Q#203 R-#102"))
         Assert.Empty(m)
         Assert.Equal(25, hzV(0))
+        Assert.Equal(-30, hzV(3))
+        Assert.Equal(-25, hzV(4))
     End Sub
 
     <Fact>
@@ -121,10 +124,93 @@ Public Class InterpreterTests
     Sub HncIfJoinsTwoComparisonsWithAndOr()
         Lathe.Ready(2)
         Dim m = Lathe.Run(Lathe.Lines("G00 X90 Z2", "#1 = 5", "#2 = 2", "IF [#1 GT 3] AND [#2 LT 5]", "G00 X70", "ENDIF",
-                                      "IF [#1 LT 3] OR [#2 GT 5]", "G00 X60", "ENDIF", "IF [#1 GT 3]", "G00 Z-1", "ENDIF"))
+                                      "IF [#1 LT 3] OR [#2 GT 5]", "N30", "G00 X60", "ENDIF", "IF [#1 GT 3]", "G00 Z-1", "ENDIF"))
         Assert.Empty(m)
         Assert.Equal(70, moveType.Dnow, 1)
         Assert.Equal(-1, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub G71PassBeyondTheContourRunsToItsLastZ()
+        ' The passes add the Z allowance W2 to what calZ gives.
+        Dim contour() As ClsG71.G71Data = {New ClsG71.G71Data With {.Gcd = "00", .Dn = 20, .Ln = 0},
+                                           New ClsG71.G71Data With {.Gcd = "01", .Dn = 20, .Ln = -30},
+                                           New ClsG71.G71Data With {.Gcd = "01", .Dn = 30, .Ln = -60}}
+        For Each g As ClsG71 In New ClsG71() {New ClsG71, New ClsG71_Hnc}
+            g.G71Data_1 = contour : g.W2 = 2
+            Assert.Equal(-60, g.calZ(61.5))
+        Next
+    End Sub
+
+    <Fact>
+    Sub HncFormulasTakeNegativeOperands()
+        Lathe.Ready(2)
+        Dim m = Lathe.Run(Lathe.Lines("#1 = -5", "#2 = SIN[-30]", "#3 = -#1"))
+        Assert.Empty(m)
+        Assert.Equal(-0.5, hzV(2), 3)
+        Assert.Equal(5, hzV(3))
+        Dim c As New myCal With {.strFamular = "1/0"}
+        Assert.Single(Lathe.Messages(Sub() c.calMain()))
+        c.strFamular = "2*3"
+        c.calMain()
+        Assert.Equal(6, c.result)
+    End Sub
+
+    <Fact>
+    Sub Gsk980ThreadCycleLineWithSpaces()
+        Lathe.Ready(0)
+        Dim m = Lathe.Run(Lathe.Lines("G00 X60 Z2", "M03 S500", "G92 X58 Z-20 F2", "X57  "))
+        Assert.Empty(m)
+        Assert.Equal(60, moveType.Dnow, 1)
+        Assert.Equal(2, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub FanucBlocksWithDoubleSpaces()
+        Lathe.Ready(4)
+        Dim m = Lathe.Run(Lathe.Lines("G98", "G00 X60  Z2", "G01 X50 F100 "))
+        Assert.Empty(m)
+        Assert.Equal(50, moveType.Dnow, 1)
+    End Sub
+
+    <Fact>
+    Sub HncSpacesVariablesChamfersAndFeedModes()
+        Lathe.Ready(2)
+        Dim m = Lathe.Run(Lathe.Lines("G00 X82 Z2", "M03 S500", "G95", "G94", "#1 = 50", "G00 X#1 Z0", "G01 X60 C1 F100", "Z-30  "))
+        Assert.Empty(m)
+        Assert.Equal(100, moveType.Fm, 1)
+        Assert.Equal(60, moveType.Dnow, 1)
+        Assert.Equal(-30, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub SiemensChamferInASubprogramReadsItsNextLine()
+        Lathe.Ready(3)
+        Dim m = Lathe.Run(Lathe.Lines("G0 X90 Z2", "CUT3"), Lathe.File("CUT3.SPF", "G0 X50 Z0", "G1 X60 CHF=1.414", "Z-30", "RET"))
+        Assert.Empty(m)
+        Assert.Equal(60, moveType.Dnow, 1)
+        Assert.Equal(-30, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub SiemensLinesWithCommentsBlockNumbersToolsAndFeeds()
+        Lathe.Ready(3)
+        Dim m = Lathe.Run(Lathe.Lines("G0 X90 Z2", "N10", "T02", "S500", "G1 X58 F0.2", "G0  X60 Z-5 ; cut"))
+        Assert.Empty(m)
+        Assert.Equal("02", moveType.mT)
+        Assert.Equal(100, moveType.Fm, 1)
+        Assert.Equal(60, moveType.Dnow, 1)
+        Assert.Equal(-5, moveType.Lnow, 1)
+    End Sub
+
+    <Fact>
+    Sub SiemensLcyc95WithoutItsContourStops()
+        Dim f As frmMain = Lathe.Ready(3)
+        Dim m = Lathe.Run(Lathe.Lines("G0 X84 Z2", "_CNAME=""NONE""", "R105=1 R106=0.5 R108=2 R110=1 R111=0.2", "LCYC95", "G0 X90 Z10"))
+        Assert.Single(m)
+        Assert.True(Esp)
+        Assert.Equal(84, moveType.Dnow, 1)
+        f.Command3.PerformClick()
     End Sub
 
     <Fact>
