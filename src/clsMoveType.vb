@@ -41,11 +41,11 @@ Public Class moveType
                 sp = 1 / 2
             Case 50 To 100
                 sp = 3 / 4
-            Case 101 To 200
+            Case Is <= 200
                 sp = 1
-            Case 201 To 300
+            Case Is <= 300
                 sp = 5 / 4
-            Case 301 To 400
+            Case Is <= 400
                 sp = 3 / 2
             Case Is > 400
                 sp = 2
@@ -263,6 +263,9 @@ Public Class moveType
                 Next
                 frmMain.txtDnow.Text = Dnext
                 frmMain.txtLnow.Text = L0
+                ' Pause and stop work as in MoveLine; a stop keeps the point reached.
+                Adr.Pause()
+                If Esp Then Dnow = Dnext : Lnow = L0 : Exit Sub
                 ' Erases the tool at the point where it was shown, so both calls must get equal
                 ' coordinates.
                 frmMain.clstool1.hideTool(mT, Dnext, L0)
@@ -279,6 +282,8 @@ Public Class moveType
                 Next
                 frmMain.txtDnow.Text = b1
                 frmMain.txtLnow.Text = Lnext
+                Adr.Pause()
+                If Esp Then Dnow = b1 : Lnow = Lnext : Exit Sub
                 frmMain.clstool1.hideTool(mT, b1, Lnext)
             Next b1
         Else
@@ -299,6 +304,8 @@ Public Class moveType
                     Next
                     frmMain.txtDnow.Text = Dnow1
                     frmMain.txtLnow.Text = L0
+                    Adr.Pause()
+                    If Esp Then Dnow = Dnow1 : Lnow = L0 : Exit Sub
                     frmMain.clstool1.hideTool(mT, Dnow1, L0)
                 Next L0
             Else 'K1 大于1时采用  v-L方式
@@ -313,6 +320,8 @@ Public Class moveType
                     Next
                     frmMain.txtDnow.Text = b1
                     frmMain.txtLnow.Text = L0
+                    Adr.Pause()
+                    If Esp Then Dnow = b1 : Lnow = L0 : Exit Sub
                     frmMain.clstool1.hideTool(mT, b1, L0)
                 Next b1
             End If
@@ -348,13 +357,13 @@ Public Class Adr 'angle direction value
         dhD = d_hD
         dL = d_L
         ' Near-axis cases skip Atan. A zero dL gives an infinite first ratio and falls to the
-        ' second test. Lth here keeps the sign of the component.
+        ' second test. Lth is the length of the component, whatever its sign.
         If Math.Abs(dhD) / Math.Abs(dL) < 0.0005 Then
             If dL > 0 Then Ang = 0 Else Ang = pi
-            Lth = dL
+            Lth = Math.Abs(dL)
         ElseIf Math.Abs(dL) / Math.Abs(dhD) < 0.0005 Then
             If dhD > 0 Then Ang = pi / 2 Else Ang = 3 * pi / 2
-            Lth = dhD
+            Lth = Math.Abs(dhD)
         Else
             ' Atan covers only -π/2 to π/2; the quadrant offset brings Ang into 0 to 2π, e.g.
             ' dL=-1, dhD=1 give 3π/4.

@@ -91,6 +91,7 @@ Public Class ClsTool
                     p.Alignment = PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(p, movePtsMR)
                 End If
+                p.Dispose()
             Else
                 frmMain.gr1.FillPolygon(Brushes.Red, movePts)
                 Dim p As Pen = New Pen(bkcolor, 2)
@@ -101,6 +102,7 @@ Public Class ClsTool
                     p.Alignment = PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(p, movePtsMR)
                 End If
+                p.Dispose()
             End If
         Else
             If highSpeed = False Then
@@ -113,6 +115,7 @@ Public Class ClsTool
                     p.Alignment = PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(p, movePts)
                 End If
+                p.Dispose()
             Else
                 frmMain.gr1.FillPolygon(Brushes.Red, movePtsMR)
                 Dim p As Pen = New Pen(bkcolor, 2)
@@ -123,6 +126,7 @@ Public Class ClsTool
                     p.Alignment = PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(p, movePts)
                 End If
+                p.Dispose()
             End If
         End If
     End Sub
@@ -148,6 +152,7 @@ Public Class ClsTool
                 p.Alignment = PenAlignment.Outset
             End If
             If Not highSpeed Then frmMain.gr.DrawPolygon(p, movePts) Else frmMain.gr1.DrawPolygon(p, movePts)
+            p.Dispose()
         Else
             For i As Short = 0 To UBound(movePts)
                 movePts(i).X = pts(i).X + dx
@@ -164,6 +169,7 @@ Public Class ClsTool
                 p.Alignment = PenAlignment.Outset
             End If
             If Not highSpeed Then frmMain.gr.DrawPolygon(p, movePtsMR) Else frmMain.gr1.DrawPolygon(p, movePtsMR)
+            p.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -197,6 +203,7 @@ Public Class ClsTool
         Else
             If Not highSpeed Then frmMain.gr.FillPolygon(bbush, movePtsMR) Else frmMain.gr1.FillPolygon(bbush, movePtsMR)
         End If
+        bbush.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same diameter-to-Y mapping as dy in showTool.

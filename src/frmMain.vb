@@ -39,6 +39,8 @@ Public Class frmMain
         End If
     End Sub
     Public Sub drawWk()
+        If gr IsNot Nothing Then gr.Dispose()
+        If gr1 IsNot Nothing Then gr1.Dispose()
         bm = New Bitmap(PictureBox1.ClientSize.Width, PictureBox1.ClientSize.Height)
         gr = Graphics.FromImage(bm)  '将bm和gr建立链接
 
@@ -60,7 +62,8 @@ Public Class frmMain
             Dim c As Color = Color.FromArgb(255, 192, 255, 255) '内圆柱区色
             Dim b1 As New SolidBrush(c)
             ' The bore starts at bLn - bLn_in, so it opens at the right-hand end of the stock.
-            gr.FillRectangle(b1, (bLn - bLn_in) * per, hh2 * per, bLn * per - 1, DD2 * per)
+            gr.FillRectangle(b1, (bLn - bLn_in) * per, hh2 * per, bLn_in * per - 1, DD2 * per)
+            b1.Dispose()
 
             PictureBox1.Image = bm
         End If
@@ -136,6 +139,7 @@ Public Class frmMain
         If dect.Width < 800 Then
             MsgBox("屏幕分辨率至少应设置为800X600，也可设置为1024X768")
             Application.Exit()
+            Exit Sub
         End If
 
         If dect.Width >= 1024 Then

@@ -67,8 +67,10 @@ er1:
     Private Sub SaveFileDialog1_FileOk(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles SaveFileDialog1.FileOk
         On Error GoTo er1
         prgFileName = SaveFileDialog1.FileName
+        ' Binary mode writes over an old file without shortening it, so the old file goes first.
+        If My.Computer.FileSystem.FileExists(prgFileName) Then My.Computer.FileSystem.DeleteFile(prgFileName)
         ' File number 1 is a fixed handle. It must be closed before any other FileOpen with number
-        ' 1.
+        ' 1, also when the write fails.
         FileOpen(1, prgFileName, OpenMode.Binary)
         FilePut(1, TextBox1.Text)
         FileClose(1)
@@ -81,6 +83,7 @@ er1:
         Me.Text = "当前文件:" & aStr
         Exit Sub
 er1:
+        FileClose(1)
         MsgBox("文件保存失败，磁盘可能无法写入。")
     End Sub
 
@@ -316,7 +319,7 @@ er1:
                 s2 = Split(tmpstr(i), " ")
                 ' For Siemens, a line of one word, or "N" plus one word, is kept as it is.
                 If ncType = 3 Then
-                    If tmpstr(i).Chars(0) = "N" Then
+                    If Strings.Left(tmpstr(i), 1) = "N" Then
                         If UBound(s2) = 1 Then tstr(i) = tmpstr(i) : GoTo L1000
                     Else : If UBound(s2) = 0 Then tstr(i) = tmpstr(i) : GoTo L1000
                     End If
@@ -586,7 +589,7 @@ L1000:  Next i
                 If Strings.Left(tmpstr(i), 1) = "/" Or Strings.Left(tmpstr(i), 1) = ";" Then GoTo L1000
                 If InStr(tmpstr(i), ";") > 0 Then GoTo L1000
                 ' An arc line without "CR=" sets checkErr and ends the whole check at once.
-                If InStr(tmpstr(i), "G2") > 0 Or InStr(tmpstr(i), "G3") > 0 Or InStr(tmpstr(i), "G02") > 0 Or InStr(tmpstr(i), "G03") > 0 Then
+                If InStr(" " & tmpstr(i) & " ", " G2 ") > 0 Or InStr(" " & tmpstr(i) & " ", " G3 ") > 0 Or InStr(" " & tmpstr(i) & " ", " G02 ") > 0 Or InStr(" " & tmpstr(i) & " ", " G03 ") > 0 Then
                     If InStr(tmpstr(i), "CR=") > 0 Then GoTo L1000
                     MsgBox(tmpstr(i) & "：本模拟软件车园弧应使用《CR=》来指定半径")
                     checkErr = True

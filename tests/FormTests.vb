@@ -11,6 +11,7 @@ Public Class FormTests
         Assert.Equal(Lathe.Cut, Lathe.Pixel(10, -10))
         Assert.NotEqual(Lathe.Black, Lathe.Pixel(100, -100))
         Assert.NotEqual(Lathe.Black, Lathe.Pixel(60, 10))
+        Assert.NotEqual(Lathe.Cut, Lathe.Pixel(10, 10))
     End Sub
 
     <Fact>

@@ -109,6 +109,34 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Sub EditorSavesSiemensCodesAndBlankLines()
+        Lathe.Ready(3)
+        Dim p As New frmPrg
+        p.Show()
+        p.prgFileName = IO.Path.GetTempFileName()
+        p.Button1.PerformClick()
+        p.TextBox1.Text = "G0 X50 Z2" & vbCrLf & "   " & vbCrLf & "G33 Z-30 K2"
+        Dim m = Lathe.Messages(Sub() p.Button2.PerformClick())
+        Assert.Single(m)
+        Assert.StartsWith("程序已保存在", m(0))
+        p.Close()
+    End Sub
+
+    <Fact>
+    Sub SaveDialogReplacesALongerFile()
+        Lathe.Ready(0)
+        Dim p As New frmPrg
+        p.Show()
+        Dim name As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(name, "G00 X90 Z2" & vbCrLf & "G01 X70 F200" & vbCrLf & "Z-10")
+        p.SaveFileDialog1.FileName = name
+        p.TextBox1.Text = "G00 X60"
+        Lathe.Messages(Sub() Lathe.Raise(p, "SaveFileDialog1_FileOk", New ComponentModel.CancelEventArgs()))
+        Assert.Equal("G00 X60", IO.File.ReadAllText(name))
+        p.Close()
+    End Sub
+
+    <Fact>
     Sub EditorOpensHidesDeletesAndCloses()
         Dim f As frmMain = Lathe.Ready(0)
         Dim file As String = IO.Path.GetTempFileName()

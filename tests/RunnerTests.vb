@@ -126,6 +126,31 @@ Public Class RunnerTests
     End Sub
 
     <Fact>
+    Sub EmergencyStopEndsAThreadMoveWhereItIs()
+        Dim f As frmMain = Lathe.Ready(0)
+        scrawSpeed = 5
+        Dim t As New Timer With {.Interval = 20}
+        AddHandler t.Tick, Sub()
+                               If moveType.mvType = 4 And Val(f.txtLnow.Text) < -5 Then t.Stop() : f.Command3.PerformClick()
+                           End Sub
+        t.Start()
+        Lathe.Run(Lathe.Lines("G00 X60 Z2", "M03 S400", "G32 Z-30 F2", "G00 X100 Z50"))
+        t.Dispose()
+        Assert.True(Esp)
+        Assert.InRange(moveType.Lnow, -29.0F, -5.0F)
+        Assert.Equal(60, moveType.Dnow, 1)
+        f.Command3.PerformClick()
+    End Sub
+
+    <Fact>
+    Sub ArcLongerThanItsDiameterIsADataError()
+        Lathe.Ready(0)
+        Dim m = Lathe.Run(Lathe.Lines("G00 X40 Z0", "G02 X40 Z-30 R10"))
+        Assert.Contains("园弧数据错误，请检查！", m)
+        Assert.True(dataErr)
+    End Sub
+
+    <Fact>
     Sub NestedSubprogramsReturnToTheirCallers()
         Dim f As frmMain = Lathe.Ready(0)
         Dim files = Lathe.File("O0003", "O0003", "G01 X76 F100", "M98 P0004", "G00 X82 Z2", "M99")
