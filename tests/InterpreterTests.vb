@@ -25,7 +25,7 @@ Public Class InterpreterTests
     <Fact>
     Sub Gsk980G70FinishesAfterG73()
         Lathe.Ready(0, True)
-        Lathe.Run(Lathe.Lines("G00 X82 Z2", "G73 U3 W0 R3", "G73 P10 Q20 U4 W0.2 F100", "N10 G00 X40", "G01 Z-30", "X60 Z-60", "N20 X82", "G70 P10 Q20"))
+        Lathe.Run(Lathe.Lines("G00 X82 Z2", "G73 U3 W0 R3 ", "G73 P10 Q20 U4 W0.2 F100", "N10 G00 X40", "G01 Z-30", "X60 Z-60", "N20 X82", "G70 P10 Q20"))
         Assert.Equal(Lathe.Cut, Lathe.Pixel(42, -15))
         Assert.Equal(Lathe.Black, Lathe.Pixel(38, -15))
     End Sub
