@@ -319,12 +319,12 @@ STARTF:
         For J9 = 1 To Len(Fmla)
             If Mid(Fmla, J9, 1) = "+" Or Mid(Fmla, J9, 1) = "-" Or Mid(Fmla, J9, 1) = "*" Or Mid(Fmla, J9, 1) = "/" Then
                 If J9 > 1 Then
-                    ' A minus right after "(", "[", "*", "/" or a function name stays attached to
-                    ' its operand, so "2*-3" splits into "2", "*", "-3" and later passes read "-3"
-                    ' as one number, not an operator.
+                    ' A minus right after "(", "*", "/", or anything that TF2 already ends with a
+                    ' space ("[" or a function name), stays attached to its operand, so "2*-3"
+                    ' splits into "2", "*", "-3" and later passes read "-3" as one number, not an
+                    ' operator.
                     isMN = Mid(Fmla, J9, 1) = "-" And _
                           (Mid(Fmla, J9 - 1, 1) = "(" Or _
-                          Mid(Fmla, J9 - 1, 1) = "[" Or _
                           Mid(Fmla, J9 - 1, 1) = "*" Or _
                           Mid(Fmla, J9 - 1, 1) = "/" Or _
                           VB.Right(TF2, 1) = Space(1))
