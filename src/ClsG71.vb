@@ -104,8 +104,8 @@ Public Class ClsG71
         ' Lets the form process input, then ends the cycle state on a data error or a stop.
         Application.DoEvents()
         If dataErr Or Esp Then
-            frmMain.frmPrg1.ln.g7x = 0
-            frmMain.frmPrg1.ln.isg70 = False
+            frmMain.frmPrg1.ln.G7X = 0
+            frmMain.frmPrg1.ln.isG70 = False
         End If
     End Sub
 

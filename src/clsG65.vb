@@ -18,7 +18,7 @@ Public Class ClsG65
     Private Qvalue As Single '变量Q值
     Private Rvalue As Single '变量R值
 
-    Private TDa As Short '刀号
+    Private hundreds As Short '变量号的百位
     Private Htype As String '宏指令代号
     Private NMark As String '目标标识号
 
@@ -79,11 +79,11 @@ Public Class ClsG65
     Private Sub doPv(ByVal i As Short)
         If Left(cmdLine(i + 1), 2) = "P#" Then
             ' Only the last three characters count and the hundreds digit is dropped: "P#123"
-            ' gives TDa 100 and Pnumber 23.
+            ' gives hundreds 100 and Pnumber 23.
             Dim num As Short = CInt(Right(cmdLine(i + 1), 3))
 
-            TDa = (num \ 100) * 100
-            Pnumber = num - TDa
+            hundreds = (num \ 100) * 100
+            Pnumber = num - hundreds
         End If
     End Sub
     Private Sub doQ(ByVal i As Short)
@@ -91,15 +91,15 @@ Public Class ClsG65
         If Left(cmdLine(i + 2), 2) = "Q#" Then
             num = CInt(Right(cmdLine(i + 2), 3))
 
-            TDa = (num \ 100) * 100
-            Qnumber = CInt(Right(cmdLine(i + 2), 3)) - TDa
+            hundreds = (num \ 100) * 100
+            Qnumber = CInt(Right(cmdLine(i + 2), 3)) - hundreds
 
             System.Diagnostics.Debug.WriteLine(cmdLine(i + 2), CStr(Qnumber))
 
             Qvalue = hzV(Qnumber)
         ElseIf Left(cmdLine(i + 2), 3) = "Q-#" Then
-            TDa = (CInt(Right(cmdLine(i + 2), 3)) \ 100) * 100
-            Qnumber = CInt(Right(cmdLine(i + 2), 3)) - TDa
+            hundreds = (CInt(Right(cmdLine(i + 2), 3)) \ 100) * 100
+            Qnumber = CInt(Right(cmdLine(i + 2), 3)) - hundreds
             Qvalue = -1 * hzV(Qnumber)
 
         ElseIf IsNumeric(cmdLine(i + 2).Substring(1)) Then
@@ -117,13 +117,13 @@ Public Class ClsG65
         ElseIf Left(cmdLine(i + 3), 2) = "R#" Then
             num = CInt(Right(cmdLine(i + 3), 3))
 
-            TDa = (num \ 100) * 100
-            Rnumber = CInt(Right(cmdLine(i + 3), 3)) - TDa
+            hundreds = (num \ 100) * 100
+            Rnumber = CInt(Right(cmdLine(i + 3), 3)) - hundreds
 
             Rvalue = hzV(Rnumber)
         ElseIf Left(cmdLine(i + 3), 3) = "R-#" Then
-            TDa = (CInt(Right(cmdLine(i + 3), 3)) \ 100) * 100
-            Rnumber = CInt(Right(cmdLine(i + 3), 3)) - TDa
+            hundreds = (CInt(Right(cmdLine(i + 3), 3)) \ 100) * 100
+            Rnumber = CInt(Right(cmdLine(i + 3), 3)) - hundreds
             Rvalue = -1 * hzV(Rnumber)
 
         ElseIf IsNumeric(cmdLine(i + 3).Substring(1)) Then

@@ -31,7 +31,7 @@ Public Class frmMain
 
     Private Sub m11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m11.Click
         ' Stock setup needs either login flag.
-        If log Or tmpLog Then
+        If Log Or tmpLog Then
             Form2.Show()
         Else
             MsgBox("请在登录窗口登录！")
@@ -143,7 +143,7 @@ Public Class frmMain
         End If
 
         If dect.Width >= 1024 Then
-            Is_1024 = True '1024分辨率系统
+            is_1024 = True '1024分辨率系统
             '作适应画布的改动
             Me.Height = 700
 
@@ -215,7 +215,7 @@ Public Class frmMain
             ' With no stock set, a logged-in user is shown the stock form but start-up still
             ' proceeds. Without a login, start-up stops.
             If bLn = 0 Or bDn = 0 Then
-                If log Or tmpLog Then
+                If Log Or tmpLog Then
                     Form2.Show()
                 Else
                     MsgBox("请在登录窗口登录！")
@@ -423,10 +423,10 @@ Public Class frmMain
     End Sub
 
     Private Sub PictureBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
-        Dim blueBrush As Brush
-        blueBrush = Brushes.Red
+        Dim redBrush As Brush
+        redBrush = Brushes.Red
         If paintDo Then
-            e.Graphics.FillRectangle(blueBrush, xx, 250, 25, 50)
+            e.Graphics.FillRectangle(redBrush, xx, 250, 25, 50)
         End If
     End Sub
 

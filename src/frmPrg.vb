@@ -158,7 +158,7 @@ er1:
                 If prgLns(runNumber) = "" Or Strings.Left(prgLns(runNumber), 1) = "/" Or Strings.Left(prgLns(runNumber), 1) = ";" Or Strings.Left(prgLns(runNumber), 1) = "(" Then
 
                 Else
-                    nc.cmdline = prgLns(runNumber)
+                    nc.cmdLine = prgLns(runNumber)
                     If runNumber = 0 Then
                         frmMain.TextBox2.Text = vbCrLf & prgLns(runNumber) & vbCrLf & If(UBound(prgLns) > 0, prgLns(runNumber + 1), "")
                         frmMain.lblLine.Text = prgLns(runNumber)
@@ -172,7 +172,7 @@ er1:
                         frmMain.TextBox2.Text = prgLns(runNumber - 1) & vbCrLf & prgLns(runNumber)
                         frmMain.lblLine.Visible = False
                     End If
-                    nc.docmdline()
+                    nc.doCmdLine()
                     ' endPrg is tested after docmdline and again after Main, so a stop request
                     ' raised by either stage ends the run before the next stage.
                     If MdlVar.endPrg = True Then Exit For

@@ -15,7 +15,7 @@ Public Class line_Hnc
         MacroHz.cmdLine = Split(cmdLine, " ")
         MacroHz.ismacro(isMacro)
         Dim Ln As Short
-        Dim XePx As Single, ZePy As Single
+        Dim radius As Single, chamfer As Single
         Dim g71hnc As ClsG71_Hnc, g72hnc As ClsG72_Hnc, g76hnc As ClsG76_Hnc
         Dim g65x As ClsG65
 
@@ -38,12 +38,12 @@ Public Class line_Hnc
                 ' skipped.
                 If LineAr(Ln) = "" Then Continue For
                 If LineAr(Ln)(0) = "R" And mG_1 = "01" Then
-                    XePx = LineAr(Ln).Substring(1)
-                    G01_r(XePx)
+                    radius = LineAr(Ln).Substring(1)
+                    G01_r(radius)
                 End If
                 If LineAr(Ln)(0) = "C" And mG_1 = "01" Then
-                    ZePy = LineAr(Ln).Substring(1)
-                    G01_c(ZePy)
+                    chamfer = LineAr(Ln).Substring(1)
+                    G01_c(chamfer)
                 End If
                 If mG_1 = "82" Then
                     If LineAr(Ln)(0) = "F" Then
@@ -87,8 +87,8 @@ Public Class line_Hnc
                         Case "80"
                             If mR <> 0 Then moveType.Dnext = mD + mR * 2
                             ' The start point is saved because the last two steps return to it.
-                            Dim With_Dnow As Single = moveType.Dnow
-                            Dim With_Lnow As Single = moveType.Lnow
+                            Dim Dnow_old As Single = moveType.Dnow
+                            Dim Lnow_old As Single = moveType.Lnow
                             moveType.mvType = 0
                             moveType.Lnext = moveType.Lnow
                             moveType.main()
@@ -100,17 +100,17 @@ Public Class line_Hnc
                             moveType.main()
                             If Esp Then Exit Sub
                             moveType.mvType = 1
-                            moveType.Dnext = With_Dnow
+                            moveType.Dnext = Dnow_old
                             moveType.main()
                             If Esp Then Exit Sub
                             moveType.mvType = 0
-                            moveType.Lnext = With_Lnow
+                            moveType.Lnext = Lnow_old
                             moveType.main()
                             If Esp Then Exit Sub
                         Case "81"
                             If mR <> 0 Then moveType.Lnext = mL + mR
-                            Dim With_Dnow As Single = moveType.Dnow
-                            Dim With_Lnow As Single = moveType.Lnow
+                            Dim Dnow_old As Single = moveType.Dnow
+                            Dim Lnow_old As Single = moveType.Lnow
                             moveType.mvType = 0
                             moveType.Dnext = moveType.Dnow
                             moveType.main()
@@ -121,11 +121,11 @@ Public Class line_Hnc
                             moveType.main()
                             If Esp Then Exit Sub
                             moveType.mvType = 1
-                            moveType.Lnext = With_Lnow
+                            moveType.Lnext = Lnow_old
                             moveType.main()
                             If Esp Then Exit Sub
                             moveType.mvType = 0
-                            moveType.Dnext = With_Dnow
+                            moveType.Dnext = Dnow_old
                             moveType.main()
                             If Esp Then Exit Sub
                         Case "82"
@@ -183,13 +183,13 @@ Public Class line_Hnc
     ''' corner's direction.
     ''' </summary>
     Sub G01_c(ByVal cf As Single)
-        Dim XpPx As Single, XpPy As Single
+        Dim nextD As Single, nextL As Single
         Dim prg As frmPrg = frmMain.frmPrg1
         If M98 Then prg = frmMain.frmPrg_sub
-        Dim xpstr As String = prg.prgLns(prg.runNumber + 1)
-        With New lineCode(xpstr)
-            XpPx = .D
-            XpPy = .L
+        Dim nextLine As String = prg.prgLns(prg.runNumber + 1)
+        With New lineCode(nextLine)
+            nextD = .D
+            nextL = .L
         End With
 
         If mD > moveType.Dnow Then
@@ -202,7 +202,7 @@ Public Class line_Hnc
             moveType.Dnext = mD
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And XpPx > mD) Then
+        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD > mD) Then
             moveType.mvType = 1
             moveType.Lnext += cf
             moveType.main()
@@ -210,7 +210,7 @@ Public Class line_Hnc
             moveType.Dnext += (cf * 2)
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And XpPy < mL) Then
+        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL < mL) Then
             moveType.mvType = 1
             moveType.Dnext += (cf * 2)
             moveType.main()
@@ -218,7 +218,7 @@ Public Class line_Hnc
             moveType.Dnext = mD
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And XpPx < mD) Then
+        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD < mD) Then
             moveType.mvType = 1
             moveType.Lnext += cf
             moveType.main()
@@ -226,7 +226,7 @@ Public Class line_Hnc
             moveType.Dnext -= (cf * 2)
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD = moveType.Dnow And mL > moveType.Lnow And XpPx < mD) Then
+        ElseIf (mD = moveType.Dnow And mL > moveType.Lnow And nextD < mD) Then
             moveType.mvType = 1
             moveType.Lnext -= cf
             moveType.main()
@@ -234,7 +234,7 @@ Public Class line_Hnc
             moveType.Dnext -= (cf * 2)
             moveType.Lnext += cf
             moveType.main()
-        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And XpPy > mL) Then
+        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL > mL) Then
             moveType.mvType = 1
             moveType.Dnext += (cf * 2)
             moveType.main()
@@ -251,13 +251,13 @@ Public Class line_Hnc
     ''' 3) depends on the turn the corner makes.
     ''' </summary>
     Sub G01_r(ByVal cf As Single)
-        Dim XpPx As Single, XpPy As Single
+        Dim nextD As Single, nextL As Single
         Dim prg As frmPrg = frmMain.frmPrg1
         If M98 Then prg = frmMain.frmPrg_sub
-        Dim xpstr As String = prg.prgLns(prg.runNumber + 1)
-        With New lineCode(xpstr)
-            XpPx = .D
-            XpPy = .L
+        Dim nextLine As String = prg.prgLns(prg.runNumber + 1)
+        With New lineCode(nextLine)
+            nextD = .D
+            nextL = .L
         End With
 
         If mD > moveType.Dnow Then
@@ -269,7 +269,7 @@ Public Class line_Hnc
             moveType.Dnext = mD
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And XpPx > mD) Then
+        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD > mD) Then
             moveType.mvType = 1
             moveType.Lnext += cf
             moveType.main()
@@ -278,7 +278,7 @@ Public Class line_Hnc
             moveType.Dnext += (cf * 2)
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And XpPy < mL) Then
+        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL < mL) Then
             moveType.mvType = 1
             moveType.Dnext += (cf * 2)
             moveType.main()
@@ -287,7 +287,7 @@ Public Class line_Hnc
             moveType.Dnext = mD
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And XpPx < mD) Then
+        ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD < mD) Then
             moveType.mvType = 1
             moveType.Lnext += cf
             moveType.main()
@@ -296,7 +296,7 @@ Public Class line_Hnc
             moveType.Dnext -= (cf * 2)
             moveType.Lnext -= cf
             moveType.main()
-        ElseIf (mD = moveType.Dnow And mL > moveType.Lnow And XpPx < mD) Then
+        ElseIf (mD = moveType.Dnow And mL > moveType.Lnow And nextD < mD) Then
             moveType.mvType = 1
             moveType.Lnext -= cf
             moveType.main()
@@ -305,7 +305,7 @@ Public Class line_Hnc
             moveType.Dnext -= (cf * 2)
             moveType.Lnext += cf
             moveType.main()
-        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And XpPy > mL) Then
+        ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL > mL) Then
             moveType.mvType = 1
             moveType.Dnext += (cf * 2)
             moveType.main()
