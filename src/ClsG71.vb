@@ -79,9 +79,9 @@ Public Class ClsG71
         ReDim G71Data_1(endN - startN)
         myPrgLns = prg.prgLns
 
-        tempS = CType(Line_Gsk980.G7X, String)
+        Dim savedG7X As Short = Line_Gsk980.G7X
         ' G7X is cleared and isPQ set only while the contour lines are parsed. G7X is restored
-        ' from the saved text afterwards.
+        ' afterwards.
         Line_Gsk980.G7X = 0 : isPQ = True
         For Pmas = startN To endN
             Ln.cmdLine = myPrgLns(Pmas)
@@ -92,15 +92,13 @@ Public Class ClsG71
             G71Data_1(Pmas - startN).Ln = Line_Gsk980.mL
             G71Data_1(Pmas - startN).Rn = Line_Gsk980.mR
         Next
-        Line_Gsk980.G7X = CType(tempS, Short)
+        Line_Gsk980.G7X = savedG7X
 
         isPQ = False
         Call runG71()
     End Sub
 
     Public Shared Sub doEsp()
-        Dim tmpN As Short
-        tmpN = 0
         ' Lets the form process input, then ends the cycle state on a data error or a stop.
         Application.DoEvents()
         If dataErr Or Esp Then
@@ -110,7 +108,7 @@ Public Class ClsG71
     End Sub
 
     Public Overridable Sub runG71()
-        Dim i, q, D As Single, tmpObj As Object, j As Short
+        Dim i, q, D As Single, j As Short
         D = G71Data_1(0).Dn + U2
 
         moveType.Dnow = D0 : moveType.Lnow = L0
@@ -148,7 +146,6 @@ Public Class ClsG71
 
         moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
-        tmpObj = frmMain.frmPrg1.runNumber
         ' Execution resumes from the Q line, because the contour lines have been consumed here.
         If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = endN Else frmMain.frmPrg1.runNumber = endN
         outG71 = True

@@ -24,7 +24,6 @@ Public Class ClsG71_Hnc
         If Line_Gsk980.M98 Then prg = frmMain.frmPrg_sub
         Dim cmdLines() As String = Split(prg.prgLns(prg.runNumber))
         Dim t As String
-        Dim auUpper As Short
         D0 = moveType.Dnow
         L0 = moveType.Lnow
 
@@ -62,7 +61,6 @@ Public Class ClsG71_Hnc
         '储存G71程序的数据
         ReDim G71Data_1(endN - startN)
         Dim all_prg() As String = prg.prgLns
-        ReDim G71Data_1(endN - startN)
         Dim cmdCode As New lineCode
         For i As Short = startN To endN
             cmdCode.cmdLine = all_prg(i)
@@ -84,7 +82,6 @@ Public Class ClsG71_Hnc
 
         If G71Au Then  '跟踪凹槽
             data_Au()
-            auUpper = UBound(G71Data_Au)
             ReDim G71Data_1(UBound(G71Data_Au))
             G71Data_1 = G71Data_Au
             ' runG71 must come before cutAu. It sets Inside and the signs of U1 and R1, and

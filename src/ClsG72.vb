@@ -5,7 +5,7 @@ Public Class ClsG72
     Inherits ClsG71
     Public Overrides Sub runG71()
         Dim i, q, L As Single
-        Dim tmpObj As Object, j As Short
+        Dim j As Short
         L = G71Data_1(0).Ln + W2
         moveType.Dnow = D0 : moveType.Lnow = L0
 
@@ -36,7 +36,6 @@ Public Class ClsG72
         Next
         moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
-        tmpObj = frmMain.frmPrg1.runNumber
         frmMain.frmPrg1.runNumber = endN : outG72 = True
 
     End Sub

@@ -6,7 +6,7 @@ Public Class ClsG73
 
     Public Overrides Sub runG71()
         Dim i As Short, q, D, L, t As Single
-        Dim tmpObj As Object, j As Short
+        Dim j As Short
 
         L = G71Data_1(0).Ln + W2
 
@@ -40,7 +40,6 @@ Public Class ClsG73
 
         moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
-        tmpObj = frmMain.frmPrg1.runNumber
         If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = endN Else frmMain.frmPrg1.runNumber = endN
         outG71 = True
     End Sub

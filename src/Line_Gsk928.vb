@@ -27,13 +27,11 @@ Public Class Line_Gsk928
 
     Public Overrides Sub Main()
         LineAr = Split(cmdLine, " ")
-        Dim i As Integer = 0
         Dim N2 As Short
         Dim objClsG71 As ClsG71_928
         Dim objClsG72 As ClsG72_928
         Dim objClsG75 As ClsG75_928
-        Dim N9 As Short = UBound(LineAr)
-        For N2 = i To N9
+        For N2 = 0 To UBound(LineAr)
             Select Case LineAr(N2)
                 ' A subprogram call or return takes the whole line, so nothing else on it is
                 ' interpreted.
@@ -170,13 +168,11 @@ LL:         If G7X > 0 Then
     End Sub
 
     Public Sub M9897()
-        Dim i As Integer = 0
         Dim bl As Boolean
         Dim oldGo As String
         Dim N2 As Short
         Dim s As String
-        Dim N9 As Short = UBound(LineAr)
-        For N2 = i To N9
+        For N2 = 0 To UBound(LineAr)
             s = LineAr(N2).Substring(1)
             Select Case LineAr(N2)(0)
                 Case "P"c

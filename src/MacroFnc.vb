@@ -6,9 +6,6 @@ Public Class MacroFnc
     ''' handled as macro control.
     ''' </summary>
     Public Shared Sub ismacro(ByRef isMcr As Boolean)
-        Dim prgLns As String() = frmMain.frmPrg1.prgLns
-        ' M98 selects the subprogram window instead of the main program.
-        If Line_Gsk980.M98 Then prgLns = frmMain.frmPrg_sub.prgLns
         Dim i As Short
         Dim tmpFml As myCal
         Dim strLine As String

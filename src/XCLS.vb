@@ -41,7 +41,7 @@ Public Class ClsG71_928
 
         G71Data_1(0).Gcd = "00" : G71Data_1(0).Dn = Dn : G71Data_1(0).Ln = L0
 
-        tempS = CType(Line_Gsk980.G7X, String)
+        Dim savedG7X As Short = Line_Gsk980.G7X
         Line_Gsk980.G7X = 0 : isPQ = True
 
         For Pmas = startN To endN
@@ -58,7 +58,7 @@ Public Class ClsG71_928
             G71Data_1(Pmas - startN + 1).Ln = Line_Gsk980.mL
             G71Data_1(Pmas - startN + 1).Rn = Line_Gsk980.mR
         Next
-        Line_Gsk980.G7X = CType(tempS, Short)
+        Line_Gsk980.G7X = savedG7X
 
         ' This dialect has no finishing allowance. Zeroing matters because the fields persist on
         ' the instance.
@@ -104,9 +104,9 @@ Public Class ClsG72_928
         ' Entry 0 starts the contour at the current diameter and Zmin.
         G71Data_1(0).Gcd = "00" : G71Data_1(0).Ln = Zmin : G71Data_1(0).Dn = D0
 
-        Dim tmp1 As String, Pmas As Short
+        Dim Pmas As Short
 
-        tmp1 = CType(Line_Gsk980.G7X, String)
+        Dim savedG7X As Short = Line_Gsk980.G7X
         Line_Gsk980.G7X = 0 : isPQ = True
 
         For Pmas = startN To endN
@@ -120,7 +120,7 @@ Public Class ClsG72_928
             G71Data_1(Pmas - startN + 1).Ln = Line_Gsk980.mL
             G71Data_1(Pmas - startN + 1).Rn = Line_Gsk980.mR
         Next
-        Line_Gsk980.G7X = CType(tmp1, Short)
+        Line_Gsk980.G7X = savedG7X
 
         isPQ = False : U2 = 0 : W2 = 0
         Call runG71()

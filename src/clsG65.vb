@@ -174,14 +174,12 @@ Public Class ClsG65
             Case "H80"  '无条件转移
                 gotoIndex = ClsG71.findN(NMark)
                 Skip = True
-                gotoIndex = ClsG71.findN(NMark)
 
             Case "H81" ' IF Qvalue EQ Rvalue GOTO P  '判别转移
                 ' Single values are compared exactly, so computed operands must match bit for bit.
                 If Qvalue = Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
 
                 Else
                     Skip = False
@@ -191,7 +189,6 @@ Public Class ClsG65
                 If Qvalue <> Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
 
                 Else
                     Skip = False
@@ -201,7 +198,6 @@ Public Class ClsG65
                 If Qvalue > Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
 
                 Else
                     Skip = False
@@ -211,7 +207,6 @@ Public Class ClsG65
                 If Qvalue < Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
 
                 Else
                     Skip = False
@@ -221,7 +216,6 @@ Public Class ClsG65
                 If Qvalue >= Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
 
                 Else
                     Skip = False
@@ -231,7 +225,6 @@ Public Class ClsG65
                 If Qvalue <= Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
 
                 Else
                     Skip = False

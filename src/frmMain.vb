@@ -522,8 +522,7 @@ Public Class frmMain
     End Sub
 
     Private Sub Label8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label8.Click
-        Dim ee As Object
-        ee = calC.calCircle(0, 110, 0, -55, 55, 3)
+        calC.calCircle(0, 110, 0, -55, 55, 3)
     End Sub
 
     Private Sub 测量ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 测量ToolStripMenuItem.Click

@@ -207,9 +207,7 @@ er1:
             ' Reached only when no exception is thrown; the Catch leaves isRunning unchanged.
             isRunning = False
         Catch ex As Exception
-            Dim strError As String
-            strError = ex.Message.ToString()
-            MsgBox(strError)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -582,7 +580,6 @@ L1000:  Next i
     Sub SmsCheck(ByRef fstr As String)
         Dim tmpstr() As String, tstr() As String
         Dim i As Short, j As Short, c As String, rp As Short
-        Dim c2 As String, rp2 As Short
         tmpstr = Split(fstr, vbCrLf)
         For i = 0 To UBound(tmpstr)
             If tmpstr(i) <> "" Then

@@ -30,7 +30,7 @@ Public Class line_Siemens : Inherits line_Hnc
             Exit Sub
         End If
 
-        Dim ts, ts2, adr, A2 As String
+        Dim ts, ts2, adr As String
         Dim n, ns As Short
         For i As Short = 0 To UBound(LineAr)
             '标号
@@ -52,7 +52,6 @@ Public Class line_Siemens : Inherits line_Hnc
                     ts = adressGetValue(ts2)
                 End If
             End If
-            A2 = Mid(LineAr(i), 3)
             If Left(LineAr(i), 1) = "R" Then        'R参数
                 ' R12=5+R1 gives n=4, ns=12 and expression "5+R1", which is stored in hzV(12).
                 n = InStr(LineAr(i), "=")
@@ -237,9 +236,7 @@ NextLine:
         ' The macro handler has already consumed this line.
         If ibreak Then Exit Sub
         '不是宏指令，继续其他程序处理-------------------------
-        Dim m_line As String
         For i As Short = 0 To UBound(LineAr)
-            m_line = LineAr(i)
             Select Case Left(LineAr(i), 1)
                 Case "K"
                     moveType.Fm = CSng(LineAr(i).Substring(1))

@@ -8,7 +8,7 @@ Class myCal
     Dim strFmlM1() As String
     Dim eR As Boolean
     Public Sub calMain()
-        Dim Ft As String, i16, J16, K16, L16, M16, N16, O16, P16, q16 As Short
+        Dim Ft As String, i16, J16, K16, L16, M16, N16, O16 As Short
         ' Guest sessions get a message, set Esp and return without touching result.
         If Log = False Then
             MsgBox("guest用户使用宏程序表达式功能受限制，请向作者免费索取口令！")
@@ -84,9 +84,9 @@ Class myCal
     End Sub
     Private Sub calN0()
         '对[]进行处理------------------------------------------------------
-        Dim f1, f2, f3, q3 As Short, haveF1 As Boolean, haveF2 As Boolean
+        Dim f1, f2, f3 As Short, haveF1 As Boolean, haveF2 As Boolean
         '------------------[]处理开始--------------------
-        Dim dk, n8, i8, f8 As Short, strFmlA() As String, ch8 As Short
+        Dim n8 As Short, strFmlA() As String, ch8 As Short
 STARTF:
         f1 = 0 : f2 = 0
         haveF1 = False : haveF2 = False
@@ -139,7 +139,7 @@ STARTF:
     ''' operand and the operator just before it.
     ''' </summary>
     Sub MDcal(ByRef fml() As String)
-        Dim bb2, L1, j2, G1, M1 As Short, A1 As String, M As Boolean, mk As String
+        Dim bb2, L1 As Short, A1 As String, M As Boolean, mk As String
         For bb2 = 0 To UBound(fml)
             A1 = fml(bb2)
             If IsNumeric(fml(bb2)) Then
@@ -156,7 +156,7 @@ STARTF:
                         fml(bb2) = ""
                         fml(bb2 - 1) = ""
                         fml(L1) = CStr(calA)
-                        M = 1
+                        M = True
                     End If
                 End If
             Else
@@ -251,7 +251,7 @@ STARTF:
     ''' Skips blank slots and applies + and - left to right, so "5 - 3 - 1" gives 1.
     ''' </summary>
     Private Function AddCal_in() As Double
-        Dim bb2, L1, j2, G1, M1 As Short, A1 As String, M As Boolean, mk As String
+        Dim L1, G1 As Short, A1 As String, M As Boolean, mk As String
         For G1 = 0 To UBound(strFmlM1)
             If strFmlM1(G1) = "" Then
                 Continue For

@@ -29,8 +29,7 @@ Public Class subPrg_980
 
             Line_Gsk980.M98 = callerM98 : frmMain.frmPrg_sub = callerPrg
         Catch ex As Exception
-            Dim allMsg As String = ex.Message.ToString
-            MsgBox(allMsg)
+            MsgBox(ex.Message)
             Line_Gsk980.M98 = callerM98 : frmMain.frmPrg_sub = callerPrg
         End Try
     End Sub
