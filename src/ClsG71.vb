@@ -128,10 +128,10 @@ Public Class ClsG71
         ' 0.5 outside give passes at 45.5, 41.5 and so on.
         q = 2 * U1
         For i = D0 + (U1 * 2) - U2 To G71Data_1(0).Dn Step q
-            moveType.mvType = "00" : moveType.Dnext = i + U2 : moveType.Lnext = L0 : moveType.main()
-            moveType.mvType = "01" : moveType.Lnext = calZ(i) + W2 : moveType.main()
-            moveType.mvType = "01" : moveType.Dnext = i + R1 + U2 : moveType.main()
-            moveType.mvType = "00" : moveType.Lnext = L0 : moveType.main()
+            moveType.mvType = mvG00 : moveType.Dnext = i + U2 : moveType.Lnext = L0 : moveType.main()
+            moveType.mvType = mvG01 : moveType.Lnext = calZ(i) + W2 : moveType.main()
+            moveType.mvType = mvG01 : moveType.Dnext = i + R1 + U2 : moveType.main()
+            moveType.mvType = mvG00 : moveType.Lnext = L0 : moveType.main()
             Call doEsp()
         Next
         ' Semi-finish pass along the contour, still offset by U2 and W2.
@@ -144,7 +144,7 @@ Public Class ClsG71
             Call doEsp()
         Next
 
-        moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
+        moveType.mvType = mvG00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
         ' Execution resumes from the Q line, because the contour lines have been consumed here.
         If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = endN Else frmMain.frmPrg1.runNumber = endN
@@ -165,7 +165,7 @@ Public Class ClsG71
 
             Call doEsp()
         Next
-        moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
+        moveType.mvType = mvG00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
         Line_Gsk980.isG70 = False
         Erase G71Data_1
         outG71 = False : outG72 = False

@@ -90,10 +90,10 @@ Public Class ClsG71_Hnc
             cutAu()
             ' The retract back to the start point moves the diameter first, then the length.
             moveType.Dnext = D0
-            moveType.mvType = 0
+            moveType.mvType = mvG00
             moveType.main()
             moveType.Lnext = L0
-            moveType.mvType = 0
+            moveType.mvType = mvG00
             moveType.main()
         Else
             runG71()
@@ -124,20 +124,20 @@ Public Class ClsG71_Hnc
         ' U1 is a per-side depth, so each pass moves the diameter by U1 * 2. The loop variable
         ' excludes the finishing allowance U2, which is added back when moving.
         For i = D0 + U1 * 2 - U2 To G71Data_1(0).Dn Step U1 * 2
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = i + U2
             moveType.Lnext = L0
             moveType.main()
 
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Lnext = calZ(i) + W2
             moveType.main()
             lastReachY = reachY
             runG71_3(i) '输入X
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Dnext = moveType.Dnow + R1
             moveType.main()
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Lnext = L0
             moveType.main()
             doEsp() '处理变量的反射
@@ -152,20 +152,20 @@ Public Class ClsG71_Hnc
         ' this block adds a pass at 30.5.
         If i - U1 * 2 + U2 > G71Data_1(0).Dn + U2 And Not Inside Or (i - U1 * 2 + U2 <= G71Data_1(0).Dn + U2 And Inside) Then
             i = G71Data_1(0).Dn + U2
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = G71Data_1(0).Dn + U2
             moveType.Lnext = L0
             moveType.main()
 
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Lnext = calZ(i) + W2
             moveType.main()
             lastReachY = reachY
             runG71_3(i)
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Dnext = moveType.Dnow + R1
             moveType.main()
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Lnext = L0
             moveType.main()
             doEsp()
@@ -216,7 +216,7 @@ Public Class ClsG71_Hnc
                     moveType.Rc = G71Data_1(j).Rn
                     moveType.main()
                 Else
-                    moveType.mvType = 1
+                    moveType.mvType = mvG01
                     moveType.Dnext = moveType.Dnow
                     moveType.Lnext = calZ(moveType.Dnow)
                     moveType.main()
@@ -272,7 +272,7 @@ Public Class ClsG71_Hnc
                     End If
                     moveType.main()
                 Else
-                    moveType.mvType = 1
+                    moveType.mvType = mvG01
                     moveType.Dnext = moveType.Dnow
                     moveType.Lnext = calZ(moveType.Dnow)
                     moveType.main()
@@ -440,10 +440,10 @@ Public Class ClsG71_Hnc
         '首先到最大的X处 to Dn(beginAu), minDNum为最深点， beginAu为起始点, endAu为终止点
         '第一刀
         moveType.Dnext = G71Data_1(beginAu).Dn + U2
-        moveType.mvType = 0
+        moveType.mvType = mvG00
         moveType.main()
         moveType.Lnext = G71Data_1(beginAu).Ln
-        moveType.mvType = 0
+        moveType.mvType = mvG00
         moveType.main()
         ' These values seed the first pass. The right wall starts just after the groove start, and
         ' the left wall starts at the groove end.
@@ -459,15 +459,15 @@ Public Class ClsG71_Hnc
             lastD = moveType.Dnow
             lastL = moveType.Lnow
             eDn = moveType.Dnow : eLn = moveType.Lnow
-            moveType.mvType = 0
+            moveType.mvType = mvG00
             moveType.Lnext = calZ_Au(e, minDNum, endAu)
-            moveType.mvType = 1 : moveType.main()
+            moveType.mvType = mvG01 : moveType.main()
             Dim tDn As Single, tLn As Single
             tDn = moveType.Dnow : tLn = moveType.Lnow
             runG71_3Left(e, minDNum, endAu)
             lastD_L = tDn : lastL_L = tLn
             moveType.Lnext = eLn : moveType.Dnext = eDn
-            moveType.mvType = 0 : moveType.main()
+            moveType.mvType = mvG00 : moveType.main()
         Next
     End Sub
     Overrides Function calZ(ByVal y As Single) As Single

@@ -20,10 +20,10 @@ Public Class ClsG72
         q = -W1
 
         For i = L0 - W1 - W2 To L Step q
-            moveType.mvType = "00" : moveType.Dnext = D0 : moveType.Lnext = i + W2 : moveType.main()
-            moveType.mvType = "01" : moveType.Dnext = calD(i) + U2 : moveType.main()
-            moveType.mvType = "01" : moveType.Lnext = i + W2 + R1 : moveType.main()
-            moveType.mvType = "00" : moveType.Dnext = D0 : moveType.main()
+            moveType.mvType = mvG00 : moveType.Dnext = D0 : moveType.Lnext = i + W2 : moveType.main()
+            moveType.mvType = mvG01 : moveType.Dnext = calD(i) + U2 : moveType.main()
+            moveType.mvType = mvG01 : moveType.Lnext = i + W2 + R1 : moveType.main()
+            moveType.mvType = mvG00 : moveType.Dnext = D0 : moveType.main()
         Next
 
         For j = 0 To UBound(G71Data_1)
@@ -34,7 +34,7 @@ Public Class ClsG72
 
             Call doEsp()
         Next
-        moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
+        moveType.mvType = mvG00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
         frmMain.frmPrg1.runNumber = endN : outG72 = True
 

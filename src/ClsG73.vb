@@ -18,7 +18,7 @@ Public Class ClsG73
             Inside = True
         End If
 
-        moveType.mvType = 00 : moveType.Dnext = D0 + 2 * U1 : moveType.Lnext = L0 + W1 : moveType.main()
+        moveType.mvType = mvG00 : moveType.Dnext = D0 + 2 * U1 : moveType.Lnext = L0 + W1 : moveType.main()
         q = U1 / R1
         t = W1 / R1
 
@@ -35,10 +35,10 @@ Public Class ClsG73
                 moveType.main()
                 Call doEsp()
             Next
-            moveType.mvType = 00 : moveType.Dnext = D0 + (U1 - i * q) * 2 : moveType.Lnext = L0 + W1 - i * t : moveType.main()
+            moveType.mvType = mvG00 : moveType.Dnext = D0 + (U1 - i * q) * 2 : moveType.Lnext = L0 + W1 - i * t : moveType.main()
         Next
 
-        moveType.mvType = 00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
+        moveType.mvType = mvG00 : moveType.Dnext = D0 : moveType.Lnext = L0 : moveType.main()
 
         If Line_Gsk980.M98 Then frmMain.frmPrg_sub.runNumber = endN Else frmMain.frmPrg1.runNumber = endN
         outG71 = True

@@ -293,22 +293,22 @@ suiv1:
                     Dim x, z As Single
                     x = moveType.Dnow
                     z = moveType.Lnow
-                    moveType.mvType = 0
+                    moveType.mvType = mvG00
                     moveType.Lnext = moveType.Lnow
                     moveType.main()
                     If Esp Then Exit Sub
 
-                    moveType.mvType = 1
+                    moveType.mvType = mvG01
                     moveType.Lnext = mL
                     moveType.Dnext = mD
                     moveType.main()
                     If Esp Then Exit Sub
 
-                    moveType.mvType = 1
+                    moveType.mvType = mvG01
                     moveType.Dnext = x
                     moveType.main()
                     If Esp Then Exit Sub
-                    moveType.mvType = 0
+                    moveType.mvType = mvG00
                     moveType.Lnext = z
                     moveType.main()
                     If Esp Then Exit Sub
@@ -318,22 +318,22 @@ suiv1:
                     Dim x, z As Single
                     x = moveType.Dnow
                     z = moveType.Lnow
-                    moveType.mvType = 0
+                    moveType.mvType = mvG00
                     moveType.Dnext = moveType.Dnow
                     moveType.main()
                     If Esp Then Exit Sub
 
-                    moveType.mvType = 1
+                    moveType.mvType = mvG01
                     moveType.Dnext = mD
                     moveType.Lnext = mL
                     moveType.main()
                     If Esp Then Exit Sub
 
-                    moveType.mvType = 1
+                    moveType.mvType = mvG01
                     moveType.Lnext = z
                     moveType.main()
                     If Esp Then Exit Sub
-                    moveType.mvType = 0
+                    moveType.mvType = mvG00
                     moveType.Dnext = x
                     moveType.main()
                     If Esp Then Exit Sub

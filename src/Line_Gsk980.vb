@@ -204,19 +204,19 @@ Public Class Line_Gsk980
                     Dim Dnow_old As Single = Dnow
                     Dim Lnow_old As Single = Lnow
 
-                    mvType = 0 ' Do G00
+                    mvType = mvG00
                     Lnext = Lnow
                     moveType.main() : If Esp Then Exit Sub
 
-                    mvType = 1 ' Do G01
+                    mvType = mvG01
                     Lnext = mL : Dnext = mD
                     moveType.main() : If Esp Then Exit Sub
 
-                    mvType = 1 ' Do G01
+                    mvType = mvG01
                     Dnext = Dnow_old
                     moveType.main() : If Esp Then Exit Sub
 
-                    mvType = 0 ' Do G00
+                    mvType = mvG00
                     Lnext = Lnow_old
                     moveType.main() : If Esp Then Exit Sub
                 Case "94"
@@ -225,19 +225,19 @@ Public Class Line_Gsk980
                     Dim Dnow_old As Single = Dnow
                     Dim Lnow_old As Single = Lnow
 
-                    mvType = 0 ' Do G00
+                    mvType = mvG00
                     Dnext = Dnow
                     moveType.main() : If Esp Then Exit Sub
 
-                    mvType = 1 ' Do G01
+                    mvType = mvG01
                     Dnext = mD : Lnext = mL
                     moveType.main() : If Esp Then Exit Sub
 
-                    mvType = 1 ' Do G01
+                    mvType = mvG01
                     Lnext = Lnow_old
                     moveType.main() : If Esp Then Exit Sub
 
-                    mvType = 0 ' Do G00
+                    mvType = mvG00
                     Dnext = Dnow_old
                     moveType.main() : If Esp Then Exit Sub
                 Case "92"
@@ -294,7 +294,7 @@ Skip_G00_G03:
         ' The spindle speed is checked before any move, so the tool stays at its start point.
         If mS <= 0 Then MsgBox("车螺纹必须有适当的主轴转速。") : Exit Sub
 
-        mvType = 0 ' Do G00
+        mvType = mvG00
         Lnext = Lnow
         moveType.main() : If Esp Then Exit Sub
 
@@ -304,11 +304,11 @@ Skip_G00_G03:
         Lnext = mL : Dnext = mD
         moveType.main() : If Esp Then Exit Sub
 
-        mvType = 0 ' Do G00
+        mvType = mvG00
         Dnext = Dnow_old
         moveType.main() : If Esp Then Exit Sub
 
-        mvType = 0 ' Do G00
+        mvType = mvG00
         Lnext = Lnow_old
         moveType.main() : If Esp Then Exit Sub
     End Sub

@@ -163,13 +163,13 @@ Public Class ClsG65
 
             Case "H31"   '三角函数 'Qsin、cos、tan =P(R)
                 ' R is an angle in degrees and the result is scaled by Q: Q 10, R 30 gives 5.
-                hzV(Pnumber) = Qvalue * Math.Sin(Rvalue * 3.1415927F / 180)
+                hzV(Pnumber) = Qvalue * Math.Sin(Rvalue * pi / 180)
 
             Case "H32"
-                hzV(Pnumber) = Qvalue * Math.Cos(Rvalue * 3.1415927F / 180)
+                hzV(Pnumber) = Qvalue * Math.Cos(Rvalue * pi / 180)
 
             Case "H33"
-                hzV(Pnumber) = Qvalue * Math.Tan(Rvalue * 3.1415927F / 180)
+                hzV(Pnumber) = Qvalue * Math.Tan(Rvalue * pi / 180)
 
             Case "H80"  '无条件转移
                 gotoIndex = ClsG71.findN(NMark)

@@ -52,7 +52,7 @@ Public Class moveType
         End Select
 
         Select Case mvType
-            Case 0  
+            Case mvG00
                 ' Rapid moves replace the feed-based speed set above.
                 If Not highSpeed Then
                     sp = 9 / 4
@@ -60,7 +60,7 @@ Public Class moveType
                     sp = 2
                 End If
                 Move0()
-            Case 1 
+            Case mvG01
                 Move1()
             Case 2  
                 Move2()

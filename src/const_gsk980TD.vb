@@ -32,20 +32,20 @@ Public Class ClsG72_Hnc
         ' Ln=0: y=7.5, 5.5, 3.5, 1.5; the loop stops before passing X0=0.5.
         For y As Single = L0 - W1 - W2 To X0 Step -W1
 
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = D0
             moveType.Lnext = y + W2
             moveType.main()
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Dnext = MyG71.calD(y) + U2
             moveType.main()
             lastReachY = reachY
             ' The previous pass's reachY is saved here because runG71_3 overwrites it.
             runG71_3(y)
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Lnext = moveType.Lnow + R1
             moveType.main()
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = D0
             moveType.main()
             ' This pass's plunge point becomes the end of the next pass's profile trace.
@@ -235,7 +235,7 @@ Public Class ClsG71_Sms
 
         moveType.Dnext = D0
         moveType.Lnext = L0
-        moveType.mvType = 0
+        moveType.mvType = mvG00
         moveType.main()
 
     End Sub
@@ -343,15 +343,15 @@ Public Class ClsG75
 
         ' Steps toward smaller Z only; with L2 above L0 the loop makes no plunge.
         For y As Single = L0 To L2 Step -du
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = D0
             moveType.Lnext = y
             moveType.main()
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Dnext = D2
             moveType.Lnext = y
             moveType.main()
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = D0
             moveType.Lnext = y
             moveType.main()
@@ -361,21 +361,21 @@ Public Class ClsG75
         ' Lnext still holds the last plunge position; if the steps missed L2, one more plunge is
         ' made at L2 so the groove reaches full width.
         If moveType.Lnext <> L2 Then
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = D0
             moveType.Lnext = L2
             moveType.main()
-            moveType.mvType = "01"
+            moveType.mvType = mvG01
             moveType.Dnext = D2
             moveType.Lnext = L2
             moveType.main()
-            moveType.mvType = "00"
+            moveType.mvType = mvG00
             moveType.Dnext = D0
             moveType.Lnext = L2
             moveType.main()
             ClsG71.doEsp()
         End If
-        moveType.mvType = "00"
+        moveType.mvType = mvG00
         moveType.Dnext = D0
         moveType.Lnext = L0
         moveType.main()
@@ -785,7 +785,7 @@ Public Class ClsG76_Sms
             moveType.Dnext = a2 + 2
         End If
 
-        moveType.mvType = 0
+        moveType.mvType = mvG00
         moveType.main()
 
 
@@ -830,11 +830,11 @@ Public Class ClsG76_Sms
                 moveType.Dnext = hzV(102) + 2
 
             End If
-            moveType.mvType = 0
+            moveType.mvType = mvG00
             moveType.main()
 
             moveType.Lnext = L0
-            moveType.mvType = 0
+            moveType.mvType = mvG00
             moveType.main()
 
         Next

@@ -91,11 +91,11 @@ Public Class frmMain
             Exit Sub
         End If
 
-        moveType.mvType = 0
-        ' Key codes 37 to 40 are Left, Up, Right and Down. Shift gives a step of 2, otherwise 0.5.
+        moveType.mvType = mvG00
+        ' Shift gives a step of 2, otherwise 0.5.
         ' Up and Down change the diameter, Left and Right the length.
         Select Case keyVal
-            Case 37 '←轴右
+            Case Keys.Left '←轴右
                 If e.Shift Then
                     moveType.Lnext = moveType.Lnow - 2
                     Call moveType.main()
@@ -103,7 +103,7 @@ Public Class frmMain
                     moveType.Lnext = moveType.Lnow - 0.5
                     Call moveType.main()
                 End If
-            Case 38 '车头方向↑
+            Case Keys.Up '车头方向↑
                 If e.Shift Then
                     moveType.Dnext = moveType.Dnow - 2
                     Call moveType.main()
@@ -111,7 +111,7 @@ Public Class frmMain
                     moveType.Dnext = moveType.Dnow - 0.5
                     Call moveType.main()
                 End If
-            Case 39 '→轴左
+            Case Keys.Right '→轴左
                 If e.Shift Then
                     moveType.Lnext = moveType.Lnow + 2
                     Call moveType.main()
@@ -119,7 +119,7 @@ Public Class frmMain
                     moveType.Lnext = moveType.Lnow + 0.5
                     Call moveType.main()
                 End If
-            Case 40  '车头方向↓
+            Case Keys.Down '车头方向↓
                 If e.Shift Then
                     moveType.Dnext = moveType.Dnow + 2
                     Call moveType.main()
@@ -265,7 +265,7 @@ Public Class frmMain
             moveType.Lnext = Lref
             ' Falls back to tool "01" when no tool has been chosen yet.
             If moveType.mT = "" Then moveType.mT = "01"
-            moveType.mvType = 0
+            moveType.mvType = mvG00
             moveType.main()
         Else
             clstool1.showTool("01", Dref, Lref)

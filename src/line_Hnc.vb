@@ -89,21 +89,21 @@ Public Class line_Hnc
                             ' The start point is saved because the last two steps return to it.
                             Dim Dnow_old As Single = moveType.Dnow
                             Dim Lnow_old As Single = moveType.Lnow
-                            moveType.mvType = 0
+                            moveType.mvType = mvG00
                             moveType.Lnext = moveType.Lnow
                             moveType.main()
                             ' After each step, Esp stops the rest of the cycle.
                             If Esp Then Exit Sub
-                            moveType.mvType = 1
+                            moveType.mvType = mvG01
                             moveType.Lnext = mL
                             moveType.Dnext = mD
                             moveType.main()
                             If Esp Then Exit Sub
-                            moveType.mvType = 1
+                            moveType.mvType = mvG01
                             moveType.Dnext = Dnow_old
                             moveType.main()
                             If Esp Then Exit Sub
-                            moveType.mvType = 0
+                            moveType.mvType = mvG00
                             moveType.Lnext = Lnow_old
                             moveType.main()
                             If Esp Then Exit Sub
@@ -111,20 +111,20 @@ Public Class line_Hnc
                             If mR <> 0 Then moveType.Lnext = mL + mR
                             Dim Dnow_old As Single = moveType.Dnow
                             Dim Lnow_old As Single = moveType.Lnow
-                            moveType.mvType = 0
+                            moveType.mvType = mvG00
                             moveType.Dnext = moveType.Dnow
                             moveType.main()
                             If Esp Then Exit Sub
-                            moveType.mvType = 1
+                            moveType.mvType = mvG01
                             moveType.Dnext = mD
                             moveType.Lnext = mL
                             moveType.main()
                             If Esp Then Exit Sub
-                            moveType.mvType = 1
+                            moveType.mvType = mvG01
                             moveType.Lnext = Lnow_old
                             moveType.main()
                             If Esp Then Exit Sub
-                            moveType.mvType = 0
+                            moveType.mvType = mvG00
                             moveType.Dnext = Dnow_old
                             moveType.main()
                             If Esp Then Exit Sub
@@ -193,52 +193,52 @@ Public Class line_Hnc
         End With
 
         If mD > moveType.Dnow Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             ' C is a per-side length, so the diameter changes by 2 * cf. With cf 2, the straight
             ' move stops 4 short on diameter and 2 short on Z.
             moveType.Dnext -= (cf * 2)
             moveType.main()
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext = mD
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD > mD) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Lnext += cf
             moveType.main()
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext += (cf * 2)
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL < mL) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext += (cf * 2)
             moveType.main()
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext = mD
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD < mD) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Lnext += cf
             moveType.main()
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext -= (cf * 2)
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD = moveType.Dnow And mL > moveType.Lnow And nextD < mD) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Lnext -= cf
             moveType.main()
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext -= (cf * 2)
             moveType.Lnext += cf
             moveType.main()
         ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL > mL) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext += (cf * 2)
             moveType.main()
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext = mD
             moveType.Lnext += cf
             moveType.main()
@@ -261,7 +261,7 @@ Public Class line_Hnc
         End With
 
         If mD > moveType.Dnow Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext -= (cf * 2)
             moveType.main()
             moveType.mvType = 3
@@ -270,7 +270,7 @@ Public Class line_Hnc
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD > mD) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Lnext += cf
             moveType.main()
             moveType.mvType = 2
@@ -279,7 +279,7 @@ Public Class line_Hnc
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL < mL) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext += (cf * 2)
             moveType.main()
             moveType.mvType = 2
@@ -288,7 +288,7 @@ Public Class line_Hnc
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD = moveType.Dnow And mL < moveType.Lnow And nextD < mD) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Lnext += cf
             moveType.main()
             moveType.mvType = 3
@@ -297,7 +297,7 @@ Public Class line_Hnc
             moveType.Lnext -= cf
             moveType.main()
         ElseIf (mD = moveType.Dnow And mL > moveType.Lnow And nextD < mD) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Lnext -= cf
             moveType.main()
             moveType.mvType = 2
@@ -306,7 +306,7 @@ Public Class line_Hnc
             moveType.Lnext += cf
             moveType.main()
         ElseIf (mD < moveType.Dnow And mL = moveType.Lnow And nextL > mL) Then
-            moveType.mvType = 1
+            moveType.mvType = mvG01
             moveType.Dnext += (cf * 2)
             moveType.main()
             moveType.mvType = 3

@@ -286,17 +286,17 @@ STARTF:
                 If vl = 90 Then
                     MsgBox("正切90度为无穷大！")
                 End If
-                Fnct = Math.Tan(vl * 3.1415927F / 180)
+                Fnct = Math.Tan(vl * pi / 180)
                 ' The Single value of pi leaves a small error, so TAN 45 and COS 90 are set to
                 ' exact values.
                 If vl = 45 Then Fnct = 1
             Case "SIN"
-                Fnct = Math.Sin(vl * 3.1415927F / 180)
+                Fnct = Math.Sin(vl * pi / 180)
             Case "COS"
-                Fnct = Math.Cos(vl * 3.1415927F / 180)
+                Fnct = Math.Cos(vl * pi / 180)
                 If vl = 90 Then Fnct = 0
             Case "ATAN"
-                Fnct = Math.Atan(vl) * 180 / 3.1415927F
+                Fnct = Math.Atan(vl) * 180 / pi
             Case "SQRT"
                 Fnct = Math.Sqrt(vl)
         End Select
