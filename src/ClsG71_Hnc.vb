@@ -474,13 +474,11 @@ Public Class ClsG71_Hnc
         If G71Au Then
             If y > dMax Then
                 calZ = G71Data_1(UBound(G71Data_1)).Ln
-                calZ = calZ
                 Exit Function
             End If
         Else
             If (y < G71Data_1(UBound(G71Data_1)).Dn And Inside) Or (y > G71Data_1(UBound(G71Data_1)).Dn And Not Inside) Then
                 calZ = G71Data_1(UBound(G71Data_1)).Ln
-                calZ = calZ
                 Exit Function
             End If
         End If
@@ -491,7 +489,6 @@ Public Class ClsG71_Hnc
             If (y >= G71Data_1(i).Dn And Inside) Or (y < G71Data_1(i).Dn And Not Inside) Then
                 If G71Data_1(i).Dn = G71Data_1(i - 1).Dn Then Continue For '处理凹槽的情况
                 calZ = do_CalZ(y, i)
-                calZ = calZ
                 Exit Function
             End If
         Next
@@ -501,7 +498,6 @@ Public Class ClsG71_Hnc
         Dim oriI As Short, endI1 As Short, way As Short
         If y > dMax Then
             calZ_Au = G71Data_1(UBound(G71Data_1)).Ln + W2
-            calZ_Au = calZ_Au
             Exit Function
         End If
         ' The scan runs from the lower end of the range toward the higher end, whichever way the
@@ -514,14 +510,12 @@ Public Class ClsG71_Hnc
         ' Above the range's end diameter, the end point's Z is returned as is, without W2.
         If y > G71Data_1(endI).Dn Then
             calZ_Au = G71Data_1(endI).Ln
-            calZ_Au = calZ_Au
             Exit Function
         Else
             For i = oriI To endI1 Step way
                 If y <= G71Data_1(i).Dn Then
                     If G71Data_1(i).Dn = G71Data_1(i - 1).Dn Then Continue For '处理凹槽的情况
                     calZ_Au = do_CalZ(y, i)
-                    calZ_Au = calZ_Au
                     Exit Function
                 End If
             Next
@@ -535,7 +529,6 @@ Public Class ClsG71_Hnc
             If y <= G71Data_1(i).Dn Then
                 If G71Data_1(i + 1).Dn = G71Data_1(i).Dn Then Continue For
                 calZ_AuRight = do_CalZ(y, i + 1)
-                calZ_AuRight = calZ_AuRight
                 Exit Function
             End If
         Next

@@ -504,7 +504,7 @@ Public Class ClsG76
 
                 Case "P"
 
-                    P1 = CStr(str1)
+                    P1 = str1
 
                 Case "Q"
                     Q1 = CSng(str1)
@@ -641,7 +641,7 @@ Public Class ClsG76_Hnc
             str1 = cmdRunLines(i).Substring(1)
             Select Case cmdRunLines(i).Chars(0)
                 Case "C"
-                    nn = CStr(str1)
+                    nn = CShort(str1)
 
                 Case "X"
                     D2 = CSng(str1)

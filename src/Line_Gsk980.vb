@@ -163,7 +163,7 @@ Public Class Line_Gsk980
 
             If (mG_1 = "32" Or mG_1 = "92") And LineAr(y) <> "" Then
                 If LineAr(y)(0) = "F" Then Fm = CSng(LineAr(y).Substring(1))
-                If LineAr(y)(0) = "I" Then Fm = CSng(25.4 / CSng(LineAr(y).Substring(1)))
+                If LineAr(y)(0) = "I" Then Fm = 25.4 / CSng(LineAr(y).Substring(1))
             End If
         Next
 
