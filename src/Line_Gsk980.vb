@@ -156,7 +156,7 @@ Public Class Line_Gsk980
                     frmMain.subPrg_980_1 = New subPrg_980
                     frmMain.subPrg_980_1.prgTimes = PrgTime
                     frmMain.subPrg_980_1.prgName = PrgName
-                    frmMain.subPrg_980_1.Main()
+                    frmMain.subPrg_980_1.main()
                 Case "M99"
                     If M98 = False Then frmMain.frmPrg1.runNumber = -1 ' 執行下一行
             End Select

@@ -225,7 +225,7 @@ Public Class moveType
             With New Adr(a)
                 l = .dL + poL '起始坐标D-L不能超过
                 ' Centre and offset are radius values, doubled to give the diameter readout.
-                d = (.dHD + poHD) * 2
+                d = (.dhD + poHD) * 2
             End With
             frmMain.clstool1.moveTool(mT, d, l)
             frmMain.txtDnow.Text = d
