@@ -128,7 +128,7 @@ suiv1:
         Dim macroName As String
         If macroactive Then Exit Sub
 
-        Dim ty_xa, ty_za As Single
+        Dim chamfer, radius As Single
 
         Dim g71 As ClsG71_Hnc
         Dim g72 As ClsG72_Hnc
@@ -244,11 +244,11 @@ suiv1:
             End If
 
             If LineAr(i)(0) = "R" And mG_1 = "01" Then
-                ty_za = LineAr(i).Substring(1)
+                radius = LineAr(i).Substring(1)
             End If
             '倒角
             If LineAr(i)(0) = "C" And mG_1 = "01" Then
-                ty_xa = LineAr(i).Substring(1)
+                chamfer = LineAr(i).Substring(1)
             End If
             'G82数据
             If mG_1 = "82" Then
