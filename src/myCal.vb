@@ -8,7 +8,7 @@ Class myCal
     Dim strFmlM1() As String
     Dim eR As Boolean
     Public Sub calMain()
-        Dim Ft As String, i16, J16, K16, L16, M16, N16, O16 As Short
+        Dim Ft As String, i16, varNo As Short
         ' Guest sessions get a message, set Esp and return without touching result.
         If Log = False Then
             MsgBox("guest用户使用宏程序表达式功能受限制，请向作者免费索取口令！")
@@ -27,30 +27,30 @@ Class myCal
             If strFml(i16).Chars(0) = "#" Then
                 ' The text after # is converted to Short, so the variable number must be a whole
                 ' number in Short range.
-                J16 = VB.Right(strFml(i16), strFml(i16).Length - 1)
-                strFml(i16) = hzV(J16)
+                varNo = VB.Right(strFml(i16), strFml(i16).Length - 1)
+                strFml(i16) = hzV(varNo)
             End If
             If VB.Left(strFml(i16), 2) = "-#" Then
-                K16 = VB.Right(strFml(i16), strFml(i16).Length - 2)
-                strFml(i16) = -hzV(K16)
+                varNo = VB.Right(strFml(i16), strFml(i16).Length - 2)
+                strFml(i16) = -hzV(varNo)
             End If
             If VB.Left(strFml(i16), 3) = "- #" Then
-                L16 = VB.Right(strFml(i16), strFml(i16).Length - 3)
-                strFml(i16) = -hzV(L16)
+                varNo = VB.Right(strFml(i16), strFml(i16).Length - 3)
+                strFml(i16) = -hzV(varNo)
             End If
             '------------------Ｒ号处理开始--------------------
             If ncType = 3 Then
                 If strFml(i16).Chars(0) = "R" Then
-                    M16 = VB.Right(strFml(i16), strFml(i16).Length - 1)
-                    strFml(i16) = hzV(M16)
+                    varNo = VB.Right(strFml(i16), strFml(i16).Length - 1)
+                    strFml(i16) = hzV(varNo)
                 End If
                 If VB.Left(strFml(i16), 2) = "-R" Then
-                    N16 = VB.Right(strFml(i16), strFml(i16).Length - 2)
-                    strFml(i16) = -hzV(N16)
+                    varNo = VB.Right(strFml(i16), strFml(i16).Length - 2)
+                    strFml(i16) = -hzV(varNo)
                 End If
                 If VB.Left(strFml(i16), 3) = "- R" Then
-                    O16 = VB.Right(strFml(i16), strFml(i16).Length - 3)
-                    strFml(i16) = -hzV(O16)
+                    varNo = VB.Right(strFml(i16), strFml(i16).Length - 3)
+                    strFml(i16) = -hzV(varNo)
                 End If
             End If
             '------------------Ｒ号处理结束--------------------
